@@ -1,6 +1,6 @@
-Imports Fennoza.AWSysBase
-Imports Fennoza.AWSysBase.SysConst
-Imports Fennoza.AWSysBase.SysServer
+Imports AWSysBase
+Imports AWSysBase.SysConst
+Imports AWSysBase.SysServer
 
 ''' <summary>
 ''' Holds one row of TrkCargoBarCode. ObjStatus decides what SaveToDB does: New inserts, Modified

@@ -1,6 +1,6 @@
 Option Explicit
 
-Imports Fennoza.AWSysBase.SysConst
+Imports AWSysBase.SysConst
 
 ''' <summary>
 ''' One stock line of table TrkStockItem. Each setter except the key marks a saved object as
@@ -8,7 +8,7 @@ Imports Fennoza.AWSysBase.SysConst
 ''' GetUpdateSQL must name the same columns.
 ''' </summary>
 Public Class TrkStockItem
-    Inherits Fennoza.AWSysBase.SysBaseCargo
+    Inherits AWSysBase.SysBaseCargo
 
     Private lObjStatus As SysObjStatusConstants
     Private strErrorMsg As String

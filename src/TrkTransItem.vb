@@ -578,7 +578,7 @@ L0:
         strSQL = strSQL & "TransArriVol=" & cTransArriVol & ","
         ' The 24-hour HH pattern keeps afternoon times distinct from morning ones. UPDATE and
         ' INSERT must use the same pattern.
-        strSQL = strSQL & "MakingDate='" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
+        strSQL = strSQL & "MakingDate='" & Microsoft.VisualBasic.Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSQL = strSQL & "MakingPersonNo='" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
         strSQL = strSQL & "TransItemBadQty=" & cTransItemBadQty & ","
         strSQL = strSQL & "TransItemBadWT=" & cTransItemBadWT & ","
@@ -637,7 +637,7 @@ L0:
         strSQL = strSQL & cTransArriQty & ","
         strSQL = strSQL & cTransArriWT & ","
         strSQL = strSQL & cTransArriVol & ","
-        strSQL = strSQL & "'" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
+        strSQL = strSQL & "'" & Microsoft.VisualBasic.Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
         strSQL = strSQL & cTransItemBadQty & ","
         strSQL = strSQL & cTransItemBadWT & ","

@@ -75,7 +75,10 @@ Public Class TsObjAddressContact
             TsObjAddressID = lTsObjAddressID
         End Get
         Set(ByVal lID As Integer)
-            lTsObjAddressID = lID
+            If lTsObjAddressID <> lID Then
+                lTsObjAddressID = lID
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -84,7 +87,10 @@ Public Class TsObjAddressContact
             ContactNo = strContactNo
         End Get
         Set(ByVal strValue As String)
-            strContactNo = strValue
+            If strContactNo <> strValue Then
+                strContactNo = strValue
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -93,7 +99,10 @@ Public Class TsObjAddressContact
             ContactName = strContactName
         End Get
         Set(ByVal strValue As String)
-            strContactName = strValue
+            If strContactName <> strValue Then
+                strContactName = strValue
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -102,7 +111,10 @@ Public Class TsObjAddressContact
             ContactTel = strContactTel
         End Get
         Set(ByVal strValue As String)
-            strContactTel = strValue
+            If strContactTel <> strValue Then
+                strContactTel = strValue
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -111,7 +123,10 @@ Public Class TsObjAddressContact
             ContactMail = strContactMail
         End Get
         Set(ByVal strValue As String)
-            strContactMail = strValue
+            If strContactMail <> strValue Then
+                strContactMail = strValue
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -120,7 +135,10 @@ Public Class TsObjAddressContact
             ContactMobile = strContactMobile
         End Get
         Set(ByVal strValue As String)
-            strContactMobile = strValue
+            If strContactMobile <> strValue Then
+                strContactMobile = strValue
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -129,7 +147,10 @@ Public Class TsObjAddressContact
             ContactType = lContactType
         End Get
         Set(ByVal lID As Integer)
-            lContactType = lID
+            If lContactType <> lID Then
+                lContactType = lID
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -138,7 +159,10 @@ Public Class TsObjAddressContact
             MakingDate = dtMakingDate
         End Get
         Set(ByVal Value As Date)
-            dtMakingDate = Value
+            If dtMakingDate <> Value Then
+                dtMakingDate = Value
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -147,7 +171,10 @@ Public Class TsObjAddressContact
             MakingPersonNo = strMakingPersonNo
         End Get
         Set(ByVal strValue As String)
-            strMakingPersonNo = strValue
+            If strMakingPersonNo <> strValue Then
+                strMakingPersonNo = strValue
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -156,7 +183,10 @@ Public Class TsObjAddressContact
             ValidFlag = lValidFlag
         End Get
         Set(ByVal Value As Integer)
-            lValidFlag = Value
+            If lValidFlag <> Value Then
+                lValidFlag = Value
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -165,7 +195,10 @@ Public Class TsObjAddressContact
             DeleteFlag = lDeleteFlag
         End Get
         Set(ByVal Value As Integer)
-            lDeleteFlag = Value
+            If lDeleteFlag <> Value Then
+                lDeleteFlag = Value
+                Call ChangeObjStatus()
+            End If
         End Set
     End Property
 
@@ -267,9 +300,8 @@ L1:
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
-                ' A NORMAL object is treated as already saved and nothing is written. The property
-                ' setters never change the status, so a caller must set ObjStatus to STATUS_UPDATE
-                ' after editing, or the edits are not saved.
+                ' A NORMAL object is treated as already saved and nothing is written. A setter that
+                ' changes a value turns NORMAL into STATUS_UPDATE, so edits are saved.
                 Case SysConst.SysObjStatusConstants.STATUS_NORMAL
                     SaveToDB = True
                 ' Any other status, such as STATUS_BOOKED, is refused.

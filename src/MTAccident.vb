@@ -567,9 +567,9 @@ L0:
         Dim strSql As String
 
         strSql = "Insert Into MTAccident ("
-        ' The column list and the value list must stay in the same order: each of the 17 columns
-        ' takes the value at the same position below.
-        strSql = strSql & "AccidentNo,"
+        ' The column list and the value list must stay in the same order: each of the 16 columns
+        ' takes the value at the same position below. AccidentNo is left out, so the database
+        ' assigns it.
         strSql = strSql & "AcdNameC,"
         strSql = strSql & "AcdNameE,"
         strSql = strSql & "RemberCode,"
@@ -587,7 +587,6 @@ L0:
         strSql = strSql & "AcdSysPoint,"
         strSql = strSql & "AccidentType"
         strSql = strSql & ") Values("
-        strSql = strSql & "'" & G_objService.SB_FormatSQLString(strAccidentNo) & "',"
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strAcdNameC) & "',"
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strAcdNameE) & "',"
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strRemberCode) & "',"
@@ -619,7 +618,8 @@ L0:
         ' updates.
         lObjStatus = SysObjStatusConstants.SysObjStatus_New
 
-        strAccidentNo = ""
+        ' -1 is the "no key" that LoadFromDB, CopyFromDB and Delete test with < 0.
+        strAccidentNo = -1
         strAcdNameC = ""
         strAcdNameE = ""
         strRemberCode = ""

@@ -719,7 +719,7 @@ L2:
 
         '判断是否与数据库连接
         If G_objService.DB_IsConnect() = True Then
-            strSQL = strSQL & "Delete MTPark Where ParkNo= '" & G_objService.SB_FormatSQLString(strKey) & "'"
+            strSQL = strSQL & "Delete From MTPark Where ParkNo= '" & G_objService.SB_FormatSQLString(strKey) & "'"
             ' The status becomes ADD at once. ClearData below resets it the same way.
             If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
                 lObjStatus = SysObjStatusConstants.SA_STATUS_ADD

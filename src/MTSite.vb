@@ -498,7 +498,7 @@ L2:
 
         '检测数据库是否联结正常
         If G_objService.DB_IsConnect = True Then
-            strSQL = strSQL & "Delete MTSite Where SiteNo= '" & G_objService.SB_FormatSQLString(strKey) & "'"
+            strSQL = strSQL & "Delete From MTSite Where SiteNo= '" & G_objService.SB_FormatSQLString(strKey) & "'"
             If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
                 '更改对象状态为对象不存在
                 lObjStatus = SysObjStatusConstants.SO_NEW

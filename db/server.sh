@@ -7,6 +7,7 @@
 # AWTRUCK_DB_PORT (3307) and AWTRUCK_DB_DIR (/tmp/awtruck-mariadb) choose the port and folder;
 # the tests and the example reach the server through the connection string in AWTRUCK_DB.
 set -euo pipefail
+export PATH="$PATH:/usr/sbin"
 root=$(cd "$(dirname "$0")/.." && pwd)
 port=${AWTRUCK_DB_PORT:-3307}
 dir=${AWTRUCK_DB_DIR:-/tmp/awtruck-mariadb}

@@ -1,5 +1,3 @@
-Imports System.Reflection
-
 ''' <summary>
 ''' The test database, named by the connection string in AWTRUCK_DB (by default the server that
 ''' db/server.sh starts). The database tests share one connected SysServer and run one at a time.

@@ -309,7 +309,7 @@ Public Class MTAccident
         If G_objService.DB_IsConnect = True Then
 
             '取数据
-            If LoadDataFromDB(lKey) = False Then Exit Function
+            If LoadDataFromDB(lKey) = False Then GoTo L1
 
             strAccidentNo = lKey
             LoadFromDB = True
@@ -326,8 +326,8 @@ Public Class MTAccident
         Exit Function
 L1:
 
-        ' Any raised error empties every field and resets status to New, so a failed load never
-        ' leaves a partly filled object.
+        ' A failed read or any raised error empties every field and resets status to New, so a
+        ' failed load never leaves a partly filled object.
         Call ClearData()
         ' These methods never clear strErrorMsg, so text from earlier failures stays in front.
         ' Reset ErrorMessage before a call to see only that call's message.
@@ -353,6 +353,7 @@ L1:
             And lObjStatus = SysObjStatusConstants.SysObjStatus_Stored Then
 
             '已经有数据在对象，不需要读数据
+            strAccidentNo = -1
             lObjStatus = SysObjStatusConstants.SysObjStatus_New
             CopyFromDB = True
         ElseIf LoadFromDB(lKey) = True Then

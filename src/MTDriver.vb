@@ -472,11 +472,11 @@ L1:
         If strKey = "" Then strKey = strDriverNo
         If strKey = "" Then Return False
 
-        ' When this key is already loaded, no query is run: the object is only marked new and
-        ' keeps its DriverNo. The caller must assign a different DriverNo before SaveToDB, or
-        ' the insert reuses the loaded key. A record in the changed state takes the reload
+        ' When this key is already loaded, no query is run: the object is only marked new and its
+        ' DriverNo is blanked as after a reload. A record in the changed state takes the reload
         ' path instead, which discards its unsaved edits.
         If strKey = strDriverNo And lObjStatus = SysConst.SysObjStatusConstants.sodsLoaded Then
+            strDriverNo = ""
             lObjStatus = SysConst.SysObjStatusConstants.sodsNew
             Return True
         End If

@@ -865,7 +865,8 @@ error_handle:
         ElseIf lKey = lTrkAccidentID And lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusLoadFromDB Then
 
             ' The same row is already loaded with no pending edits, so the fields already match
-            ' the database and only the state changes. The key stays as it is in this branch.
+            ' the database and are not read again. The key is cleared as after a reload.
+            lTrkAccidentID = -1
             lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusInsertMode
             CopyFromDB = True
         Else

@@ -1321,6 +1321,7 @@ L1:
         If lKey < 0 Then
             CopyFromDB = False
         ElseIf lKey = lTrkCarBillID And lObjStatus = SysObjStatusConstants.objNormal Then
+            lTrkCarBillID = -1
             lObjStatus = SysObjStatusConstants.objNew
             CopyFromDB = True
         ElseIf LoadFromDB(lKey) Then

@@ -313,8 +313,7 @@ L1:
         If lKey < 0 Then
             CopyFromDB = False
         ElseIf lKey = lTrkCarLinerID And lObjStatus = SysObjStatusConstants.sysInDBList Then
-            ' In this branch the ID keeps the source key until SaveToDB replaces it with the newly
-            ' inserted ID.
+            lTrkCarLinerID = -1
             lObjStatus = SysObjStatusConstants.sysNewObj '对象状态_新对象
             CopyFromDB = True
         Else

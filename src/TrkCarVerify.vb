@@ -392,6 +392,7 @@ LoadFromDB_Error:
 		If lKey < 0 Then
 			CopyFromDB = False
 		ElseIf lKey = lTrkCarVerifyID And lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_SAVED Then 
+			lTrkCarVerifyID = -1
 			lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_NEW
 			CopyFromDB = True
 		ElseIf LoadFromDB(lKey) = True Then 

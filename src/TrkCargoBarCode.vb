@@ -223,6 +223,7 @@ L1:
         If lKey < 0 Then
             Return False
         ElseIf lKey = lTrkCargoBarCodeID And lObjStatus = SysObjStatusConstants.lConst_Status_Unchanged Then
+            lTrkCargoBarCodeID = -1
             lObjStatus = SysObjStatusConstants.lConst_Status_New
             Return True
         ElseIf LoadFromDB(lKey) = True Then

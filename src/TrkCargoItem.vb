@@ -981,6 +981,7 @@ LoadFromDBError:
         If (lKey < 0) Then
             CopyFromDB = False
         ElseIf ((lKey = lTrkCargoItemID) And (lObjStatus = SysObjStatusConstants.Old)) Then
+            lTrkCargoItemID = -1
             lObjStatus = SysObjStatusConstants.New_Row
             CopyFromDB = True
         ElseIf (LoadFromDB(lKey)) Then

@@ -281,8 +281,9 @@ L1:
 		End If
 
 		' This object already holds that row unchanged, so the database is not read again. The ID
-		' is kept, but GetInsertSQL never writes it and SaveToDB overwrites it with the new key.
+		' goes to -1 as after a reload.
 		If lKey = lTrkDriverID And lObjStatus = SysObjStatusConstants.SysObjStatusReaded Then
+			lTrkDriverID = -1
 			lObjStatus = SysObjStatusConstants.SysObjStatusInit
 			Return True
 		End If

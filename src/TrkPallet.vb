@@ -315,6 +315,7 @@ L1:
         If lKey < 0 Then
             CopyFromDB = False
         ElseIf lKey = lTrkPalletID And lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_LOAD Then
+            lTrkPalletID = -1
             lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_NEW
             Return True
         ElseIf LoadFromDB(lKey) Then

@@ -268,9 +268,10 @@ LoadFromDB_Err:
         ElseIf lKey = lTrkScoreID And lObjStatus = SysConst.SysObjStatusConstants.OBJ_SAVED Then
             '主键相同，并处在已存盘状态，则直接作为新对象
             lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
-            ' The fields already match the saved row, so nothing is reloaded. The old key stays in
-            ' lTrkScoreID until SaveToDB overwrites it with the new insert ID, and the next save
-            ' inserts a second rating row.
+            ' The fields already match the saved row, so nothing is reloaded. The key goes to -1
+            ' until SaveToDB stores the new insert ID, and the next save inserts a second rating
+            ' row.
+            lTrkScoreID = -1
             CopyFromDB = True
         ElseIf LoadFromDB(lKey) Then
             '从数据库中读取新的数据

@@ -418,10 +418,11 @@ L1:
             CopyFromDB = False
         Else
             ' If this key is already loaded and has no unsaved edits, the row is not read again.
-            ' The status just flips to New and the old TrkStockID stays; the insert ignores it,
-            ' and SaveToDB then overwrites it with the new key. A Changed object takes the next
-            ' branch and is reloaded, which drops its edits.
+            ' The status just flips to New and TrkStockID goes to -1 until SaveToDB stores the
+            ' new key. A Changed object takes the next branch and is reloaded, which drops its
+            ' edits.
             If lKey = lTrkStockID And lObjStatus = SysConst.cSysObjLoaded Then
+                lTrkStockID = -1
                 lObjStatus = SysConst.cSysObjNew
                 CopyFromDB = True
             ElseIf LoadFromDB(lKey) Then

@@ -279,10 +279,10 @@ ErrorHandler:
 
 
         ' When the requested key is the one already held and the object is unchanged, no
-        ' database read is made. Only the status becomes new and the key field keeps its
-        ' value. SaveToDB then inserts the row and replaces the key with the one the database
-        ' returns.
+        ' database read is made. The status becomes new and the key -1. SaveToDB then inserts
+        ' the row and takes the key that the database returns.
         If lKey = lTrkStockBarCodeID And lObjStatus = SysObjStatusConstants.SysObjStatusNormal Then
+            lTrkStockBarCodeID = -1
             lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
             Exit Function

@@ -514,6 +514,7 @@ L1:
         ' This shortcut skips the database when the same row is already loaded and unedited. A
         ' Changed object with the same key is reloaded instead, which discards its edits.
         If lKey = lTrkStockDetailID And lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusReady Then
+            lTrkStockDetailID = -1
             lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusNew
             Return True
         End If

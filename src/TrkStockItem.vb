@@ -493,6 +493,7 @@ L1:
         If lKey < 0 Then
             CopyFromDB = False
         ElseIf (lKey = lTrkStockItemID And lObjStatus = SysObjStatusConstants.SysObjStatusSaved) Then
+            lTrkStockItemID = -1
             lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         ElseIf LoadFromDB(lKey) = True Then

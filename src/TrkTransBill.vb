@@ -506,6 +506,7 @@ L1:
         If lKey < 0 Then
             CopyFromDB = False
         ElseIf lKey = lTrkTransBillID And lObjStatus = SysObjStatusConstants.StateBrowse Then
+            lTrkTransBillID = -1
             lObjStatus = SysObjStatusConstants.StateNew
             CopyFromDB = True
         Else

@@ -395,11 +395,11 @@ L1:
             Exit Function
         End If
 
-        ' The fields already match the stored row, so only the status flips to NEW. The old ID
-        ' stays until SaveToDB overwrites it with the inserted one, and the insert never sends the
-        ' ID.
+        ' The fields already match the stored row, so only the status flips to NEW and the ID to
+        ' -1 until SaveToDB stores the inserted one; the insert never sends the ID.
         If lKey = lTrkTransItemID And lObjStatus = OBJ_STATUS_UNCHANGE Then
             'Copy the data without loading from DB.
+            lTrkTransItemID = -1
             lObjStatus = OBJ_STATUS_NEW
 
             CopyFromDB = True

@@ -175,9 +175,9 @@ ErrorHandle:
         If lKey < 0 Then lKey = lLinerSiteID
         If lKey < 0 Then Return False
         ' The same key is already loaded and unedited, so the fields in memory match the row and
-        ' only the status flips to NEW_. LinerSiteID keeps the source key until SaveToDB replaces
-        ' it with the inserted one.
+        ' only the status flips to NEW_. LinerSiteID is -1 until SaveToDB stores the inserted one.
         If lKey = lLinerSiteID And lObjStatus = SysConst.SysObjStatusConstants.READ Then 
+            lLinerSiteID = -1
             lObjStatus = SysConst.SysObjStatusConstants.NEW_
             Return True
         Else

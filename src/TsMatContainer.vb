@@ -188,9 +188,10 @@ ErrorHandle:
         If lKey < 0 Then lKey = lMatContainerID
         If lKey < 0 Then Return False
         ' The same key is already loaded and unedited, so the fields in memory match the row and
-        ' only the status flips to NEW_. MatContainerID keeps the source key until SaveToDB
-        ' replaces it with the inserted one.
+        ' only the status flips to NEW_. MatContainerID is -1 until SaveToDB stores the inserted
+        ' one.
         If lKey = lMatContainerID And lObjStatus = SysConst.SysObjStatusConstants.READ Then 
+            lMatContainerID = -1
             lObjStatus = SysConst.SysObjStatusConstants.NEW_
             Return True
         Else

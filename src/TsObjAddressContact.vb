@@ -253,9 +253,10 @@ L1:
         End If
 
         ' When the object already holds this key unchanged, it only switches to NEW and skips the
-        ' reload. The ID is not reset to -1 in this branch.
+        ' reload. The ID goes to -1 as after a reload.
         If lKey = lTsObjAddressContactID And lObjStatus = SysConst.SysObjStatusConstants.STATUS_NORMAL Then
             '同一个对象不必重新加载
+            lTsObjAddressContactID = -1
             lObjStatus = SysConst.SysObjStatusConstants.STATUS_NEW
             CopyFromDB = True
             Exit Function
@@ -466,6 +467,7 @@ L0:
         strContactMail = ""
         strContactMobile = ""
         lContactType = -1
+        strMakingPersonNo = ""
         ' The string is converted to a Date on assignment. It stands for an unset date and is also
         ' what gets inserted if no date is set.
         dtMakingDate = "1900-01-01"

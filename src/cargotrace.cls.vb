@@ -304,6 +304,7 @@ ErrorHandler:
         If lKey < 0 Then
             Return False
         ElseIf lKey = lTrkTraceID And lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT Then
+            lTrkTraceID = -1
             lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
             Return True
         ElseIf LoadFromDB(lKey) = True Then

@@ -180,6 +180,7 @@ ErrorHandler:
         If lKey < 0 Then
             Return False
         ElseIf lKey = lTrkTransBarCodeID And lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT Then
+            lTrkTransBarCodeID = -1
             lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
             Return True
         ElseIf LoadFromDB(lKey) = True Then

@@ -96,8 +96,11 @@ Public Module RoundTrip
         Assert.True(objCopied.LoadFromDB(vCopyKey), objCopied.ErrorMessage)
         AssertSameColumns(objLoaded, objCopied, strKey)
 
-        ' A copy of the row that an object holds unchanged inserts a new row too.
+        ' A copy of the row that an object holds unchanged inserts a new row too. Until then it
+        ' holds no key, so Delete without one leaves the source row; MTPark and MTSite keep the
+        ' source number for the caller to change.
         Assert.True(objUpdated.CopyFromDB(), objUpdated.ErrorMessage)
+        If Not (TypeOf objNew Is MTPark OrElse TypeOf objNew Is MTSite) Then Assert.False(objUpdated.Delete())
         If vNewKey IsNot Nothing Then CallByName(objUpdated, strKey, CallType.Let, vNewKey & "D")
         Assert.True(objUpdated.SaveToDB(), objUpdated.ErrorMessage)
         Assert.DoesNotContain(keyOf(objUpdated), {vKey, vCopyKey})

@@ -102,9 +102,10 @@ Public Class MasterDataTests
     <InlineData(GetType(MTDriver))>
     <InlineData(GetType(MTPark))>
     <InlineData(GetType(MTSite))>
-    Public Sub DeleteWithoutKeyAndLoadOfAMissingKeyAnswerFalse(objClass As Type)
+    Public Sub CopyOrDeleteWithoutKeyAndLoadOfAMissingKeyAnswerFalse(objClass As Type)
         Dim objRow As Object = Activator.CreateInstance(objClass)
         Assert.True(objRow.SetService(objService))
+        Assert.False(objRow.CopyFromDB())
         Assert.False(objRow.Delete())
         Assert.Equal("请输入编号!", CStr(objRow.ErrorMessage))
         Assert.False(objRow.LoadFromDB(If(objClass Is GetType(MTAccident), CObj(999999), "NoSuchNo")))

@@ -499,6 +499,7 @@ L1:
         If Upd.EOF = True Then
 
             LoadDataFromDB = False
+            Upd.Close()
             Exit Function
         End If
         LoadDataFromDB = True
@@ -521,8 +522,10 @@ L1:
         cAcdSysPoint = G_objService.SB_MyVal(Upd.Fields("AcdSysPoint").Value)
         lAccidentType = G_objService.SB_MyVal(Upd.Fields("AccidentType").Value)
 
+        Upd.Close()
         Exit Function
 L0:
+        If Not Upd Is Nothing Then Upd.Close()
 
         strErrorMsg = strErrorMsg & Err.Description
         LoadDataFromDB = False

@@ -607,7 +607,7 @@ L1:
 
         objRec = G_objService.DB_ExecSelectSQL(strSQL, False)
 
-        If objRec.EOF Then Return False
+        If objRec.EOF Then objRec.Close() : Return False
 
         ' The return value is set to True before the fields are read. A conversion error on
         ' any column jumps to L0 and returns False, and the fields assigned before that point
@@ -643,9 +643,11 @@ L1:
         strTel = G_objService.SB_MyTrim(objRec.Fields("Tel").Value)
         strDriverPic = G_objService.SB_MyTrim(objRec.Fields("DriverPic").Value)
 
+        objRec.Close()
         Exit Function
 
 L0:
+        If Not objRec Is Nothing Then objRec.Close()
 
         strErrorMsg = strErrorMsg & ErrorToString()
         Return False

@@ -761,6 +761,7 @@ L1:
         If rsData.EOF Then
             '数据库中没有记录
             bReturn = False
+            rsData.Close()
             Exit Function
         End If
         bReturn = True
@@ -800,8 +801,10 @@ L1:
         strCarCodeCurr = G_objService.SB_MyTrim(rsData.Fields("CarCodeCurr").Value)
         strCarCodeBef = G_objService.SB_MyTrim(rsData.Fields("CarCodeBef").Value)
 
+        rsData.Close()
         Return bReturn
 L0:
+        If Not rsData Is Nothing Then rsData.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         Return False
     End Function
@@ -1012,5 +1015,6 @@ L0:
         Else
             CheckKeyExist = True
         End If
+        rData.Close()
     End Function
 End Class

@@ -531,7 +531,7 @@ L1:
 
         rsTmp = G_objService.DB_ExecSelectSQL("Select * From MTSite Where SiteNo = '" & G_objService.SB_FormatSQLString(strKey) & "'", False)
         ' No matching row gives False with no message of its own.
-        If rsTmp.EOF = True Then LoadDataFromDB = False : Exit Function
+        If rsTmp.EOF = True Then LoadDataFromDB = False : rsTmp.Close() : Exit Function
 
         LoadDataFromDB = True
 
@@ -562,9 +562,11 @@ L1:
         strSiteAreaNo = G_objService.SB_MyTrim(rsTmp.Fields("SiteAreaNo").Value)
         strSiteAddr = G_objService.SB_MyTrim(rsTmp.Fields("SiteAddr").Value)
 
+        rsTmp.Close()
         Exit Function
 
 L0:
+        If Not rsTmp Is Nothing Then rsTmp.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
         Exit Function
@@ -735,5 +737,6 @@ L0:
         ' reports it.
         rsTmp = G_objService.DB_ExecSelectSQL("Select SiteNo From MTSite Where SiteNo='" & G_objService.SB_FormatSQLString(strNo) & "'", False)
         If rsTmp.EOF = True Then CheckKeyExist = False Else CheckKeyExist = True
+        rsTmp.Close()
     End Function
 End Class

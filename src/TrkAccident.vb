@@ -1034,6 +1034,7 @@ error_handle:
         ' unchanged, and the caller decides what to clear.
         If rsData.EOF = True Then
             LoadDataFromDB = False
+            rsData.Close()
             Exit Function
         Else
             LoadDataFromDB = True
@@ -1098,9 +1099,11 @@ error_handle:
         strWMSOrderBillCode = G_objService.SB_MyTrim(rsData.Fields("WMSOrderBillCode").value)
         ' Success leaves the recordset's row copied into the members. LoadFromDB then sets the key
         ' and the state.
+        rsData.Close()
         Exit Function
 
 error_handle:
+        If Not rsData Is Nothing Then rsData.Close()
 
 
         strErrorMsg = strErrorMsg & ErrorToString()

@@ -1451,6 +1451,7 @@ L1:
         objRSTC = G_objService.DB_ExecSelectSQL("Select * From TrkCarBill Where TrkCarBillID = " & lKey, False)
         If objRSTC.EOF Then
             LoadDataFromDB = False
+            objRSTC.Close()
             Exit Function
         End If
 
@@ -1551,8 +1552,10 @@ L1:
         strReserveCode = G_objService.SB_MyTrim(objRSTC.Fields("ReserveCode").Value)
         lReserveNum = CInt(G_objService.SB_MyVal(objRSTC.Fields("ReserveNum").Value))
 
+        objRSTC.Close()
         Exit Function
 L0:
+        If Not objRSTC Is Nothing Then objRSTC.Close()
         ' Fields assigned before the failing one keep their new values. The only caller,
         ' LoadFromDB, clears all of them afterwards.
         strErrorMsg = strErrorMsg & ErrorToString()

@@ -412,7 +412,7 @@ L1:
         Dim rdsTmp As ADODB.Recordset
         rdsTmp = G_objService.DB_ExecSelectSQL("Select * From TrkCarLiner Where TrkCarLinerID = " & lKey, False)
         ' No matching row gives False with no message of its own.
-        If rdsTmp.EOF Then LoadDataFromDB = False : Exit Function
+        If rdsTmp.EOF Then LoadDataFromDB = False : rdsTmp.Close() : Exit Function
         ' The result is set to True before the fields are read. If any read raises an error,
         ' control jumps to L0 and returns False with the fields half filled; LoadFromDB then
         ' clears them.
@@ -437,8 +437,10 @@ L1:
         strLinerNote = G_objService.SB_MyTrim(rdsTmp.Fields("LinerNote").Value)
         dtMakingDate = G_objService.DB_MyDate(rdsTmp.Fields("MakingDate").Value)
         strMakingPersonNo = G_objService.SB_MyTrim(rdsTmp.Fields("MakingPersonNo").Value)
+        rdsTmp.Close()
         Exit Function
 L0:
+        If Not rdsTmp Is Nothing Then rdsTmp.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
     End Function

@@ -525,6 +525,7 @@ Delete_Error:
 		' error text.
 		If rsData.EOF Then
 			LoadDataFromDB = False
+			rsData.Close()
 			Exit Function
 		Else
 			LoadDataFromDB = True
@@ -555,9 +556,11 @@ Delete_Error:
 		strMakingPersonNo = G_objService.SB_MyTrim(rsData.Fields("MakingPersonNo").Value)
 		strVeriNote = G_objService.SB_MyTrim(rsData.Fields("VeriNote").Value)
 		
+		rsData.Close()
 		Exit Function
 		
 LoadDataFromDB_Error: 
+		If Not rsData Is Nothing Then rsData.Close()
 		strErrorMsg = strErrorMsg & ErrorToString()
 		LoadDataFromDB = False
 	End Function

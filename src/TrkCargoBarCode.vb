@@ -324,7 +324,7 @@ L1:
         Dim rs As ADODB.Recordset
         ' The first row decides the outcome. EOF means no row has this key.
         rs = G_objService.DB_ExecSelectSQL("Select * From TrkCargoBarCode Where TrkCargoBarCodeID = " & lKey, False)
-        If rs.EOF = True Then Return False
+        If rs.EOF = True Then rs.Close() : Return False
 
         ' This overwrites the ID with the value stored in the row.
         lTrkCargoBarCodeID = G_objService.SB_MyVal(rs.Fields("TrkCargoBarCodeID").Value)
@@ -339,8 +339,10 @@ L1:
         dtBCFlagDate = G_objService.DB_MyDate(rs.Fields("BCFlagDate").Value)
         strBCFlagPersonNo = G_objService.SB_MyTrim(rs.Fields("BCFlagPersonNo").Value)
 
+        rs.Close()
         Return True
 L0:
+        If Not rs Is Nothing Then rs.Close()
         strErrorMsg = strErrorMsg + ErrorToString()
         Return False
     End Function

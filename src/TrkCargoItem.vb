@@ -1109,6 +1109,7 @@ DeleteError:
         ' previous values until the caller clears them.
         If (rsTmp.EOF) Then
             LoadDataFromDB = False
+            rsTmp.Close()
             Exit Function
         End If
 
@@ -1182,9 +1183,11 @@ DeleteError:
         dtCargoItemSignDate = G_objService.DB_MyDate(rsTmp.Fields("CargoItemSignDate").Value)
         dtRailWayStationDate = G_objService.DB_MyDate(rsTmp.Fields("RailWayStationDate").Value)
 
+        rsTmp.Close()
         Exit Function
 
 LoadDataError:
+        If Not rsTmp Is Nothing Then rsTmp.Close()
 
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False

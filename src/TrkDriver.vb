@@ -398,6 +398,7 @@ L1:
 		' object.
 		If hR.EOF = True Then
 			LoadDataFromDB = False
+			hR.Close()
 			Exit Function
 		End If
 
@@ -419,8 +420,10 @@ L1:
 		cDriverLatitude =G_objService.SB_MyVal(hR.Fields("DriverLatitude").Value)		'*司机纬度 DriverLatitude
 		strDriverLocation =G_objService.SB_MyTrim(hR.Fields("DriverLocation").Value)		'*司机地址 DriverLocation
 
+		hR.Close()
 		Exit Function
 L0:
+		If Not hR Is Nothing Then hR.Close()
 		strErrorMsg = strErrorMsg & ErrorToString()
 		Return False
 	End Function

@@ -436,6 +436,7 @@ L1:
         ' An empty recordset means no such ID. LoadFromDB then clears the object.
         If rsObj.EOF Then
             LoadDataFromDB = False
+            rsObj.Close()
             Exit Function
         End If
         LoadDataFromDB = True
@@ -458,8 +459,10 @@ L1:
         lCheckFlag = G_objService.SB_MyVal(rsObj.Fields("CheckFlag").Value)
         strCheckPersonNo = G_objService.SB_MyTrim(rsObj.Fields("CheckPersonNo").Value)
         dtCheckDate = G_objService.DB_MyDate(rsObj.Fields("CheckDate").Value)
+        rsObj.Close()
         Exit Function
 L0:
+        If Not rsObj Is Nothing Then rsObj.Close()
         strErrorMsg = strErrorMsg & Err.Description
         Return False
     End Function

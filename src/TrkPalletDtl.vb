@@ -347,6 +347,7 @@ Delete_Err:
         ' No matching row returns False without adding a message of its own.
         If qy.EOF Then
             LoadDataFromDB = False
+            qy.Close()
             Exit Function
         End If
 
@@ -362,8 +363,10 @@ Delete_Err:
         strPalletDtlCode = G_objService.SB_MyTrim(qy.Fields("PalletDtlCode").Value) '子货物编码（内部码）
         dtMakingDate = G_objService.DB_MyDate(qy.Fields("MakingDate").Value) '制单日期
         strMakingPersonNo = G_objService.SB_MyTrim(qy.Fields("MakingPersonNo").Value) '制单人编号
+        qy.Close()
         Exit Function
 LoadDataFromDB_Err:
+        If Not qy Is Nothing Then qy.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
     End Function

@@ -391,6 +391,7 @@ Delete_Err:
         ' No matching row returns False without adding a message of its own.
         If qy.EOF Then
             LoadDataFromDB = False
+            qy.Close()
             Exit Function
         End If
 
@@ -409,8 +410,10 @@ Delete_Err:
         strMakingPresonNo = G_objService.SB_MyTrim(qy.Fields("MakingPresonNo").Value) '制单人编号
         dtMakingDate = G_objService.DB_MyDate(qy.Fields("MakingDate").Value) '制单日期时间
         strScoreNote = G_objService.SB_MyTrim(qy.Fields("ScoreNote").Value) '评语
+        qy.Close()
         Exit Function
 LoadDataFromDB_Err:
+        If Not qy Is Nothing Then qy.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
     End Function

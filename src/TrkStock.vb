@@ -530,7 +530,7 @@ L1:
         ' If no row matches, this returns False with the fields untouched; LoadFromDB then clears
         ' them.
         If myRS.EOF Then
-            LoadDataFromDB = False : Exit Function
+            LoadDataFromDB = False : myRS.Close() : Exit Function
         End If
         LoadDataFromDB = True
         ' Fields are assigned directly, not through the properties, so loading never marks the
@@ -571,8 +571,10 @@ L1:
         cStockSmallQty = G_objService.SB_MyVal(myRS.Fields("StockSmallQty").Value)
         cStockSmallWT = G_objService.SB_MyVal(myRS.Fields("StockSmallWT").Value)
         cStockSmallVol = G_objService.SB_MyVal(myRS.Fields("StockSmallVol").Value)
+        myRS.Close()
         Exit Function
 L0:
+        If Not myRS Is Nothing Then myRS.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
         Exit Function

@@ -426,7 +426,7 @@ ErrorHandler:
 
         LoadDataFromDB = False
         ' No matching row returns False, and LoadFromDB then clears the object.
-        If rsData.EOF Then Exit Function
+        If rsData.EOF Then rsData.Close() : Exit Function
         LoadDataFromDB = True
 
         lTrkStockBarCodeID = G_objService.SB_MyVal(rsData.Fields("TrkStockBarCodeID").Value) 'TrkStockBarCodeID
@@ -438,9 +438,11 @@ ErrorHandler:
         dtOutDate = G_objService.DB_MyDate(rsData.Fields("OutDate").Value) 'OutDate
         strOutPersonNo = G_objService.SB_MyTrim(rsData.Fields("OutPersonNo").Value) 'OutPersonNo
 
+        rsData.Close()
         Exit Function
 
 ErrorHandler:
+        If Not rsData Is Nothing Then rsData.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
     End Function
 

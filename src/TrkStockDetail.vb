@@ -648,6 +648,7 @@ L1:
         ' With no row there is nothing to read, so it leaves before any field is overwritten.
         If objRs.EOF Then
             bReturn = False
+            objRs.Close()
             Exit Function
         Else
             bReturn = True
@@ -729,9 +730,11 @@ L1:
         cStockDtlSmallVol = G_objService.SB_MyVal(objRs.Fields("StockDtlSmallVol").Value)
 
 
+        objRs.Close()
         Return bReturn
 
 L0:
+        If Not objRs Is Nothing Then objRs.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
 
         Return False

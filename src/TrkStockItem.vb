@@ -620,6 +620,7 @@ L1:
         ' failure and clears the data.
         If rds.EOF Then
             LoadDataFromDB = False
+            rds.Close()
             Exit Function
         End If
         ' True is set before the fields are read. If reading a field raises an error, L0 resets it
@@ -655,8 +656,10 @@ L1:
         cStockItemSmallWT = G_objService.SB_MyVal(rds.Fields("StockItemSmallWT").Value)
         cStockItemSmallVol = G_objService.SB_MyVal(rds.Fields("StockItemSmallVol").Value)
 
+        rds.Close()
         Exit Function
 L0:
+        If Not rds Is Nothing Then rds.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
     End Function

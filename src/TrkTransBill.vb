@@ -633,6 +633,7 @@ L1:
         objRs = G_objService.DB_ExecSelectSQL(strSQL, False)
         If objRs.EOF Then
             LoadDataFromDB = False
+            objRs.Close()
             Exit Function
         End If
 
@@ -671,9 +672,11 @@ L1:
         cTransBillSignWT = G_objService.SB_MyVal(objRs.Fields("TransBillSignWT").Value)
         cTransBillSignVol = G_objService.SB_MyVal(objRs.Fields("TransBillSignVol").Value)
 
+        objRs.Close()
         Exit Function
 
 L0:
+        If Not objRs Is Nothing Then objRs.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         Return False
     End Function

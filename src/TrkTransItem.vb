@@ -523,6 +523,7 @@ L1:
         ' No matching row returns False without adding a message of its own.
         If rs.EOF Then
             LoadDataFromDB = False
+            rs.Close()
             Exit Function
         End If
 
@@ -551,8 +552,10 @@ L1:
         cTransItemSignQty = G_objService.SB_MyVal(rs.Fields("TransItemSignQty").Value)
         cTransItemSignWT = G_objService.SB_MyVal(rs.Fields("TransItemSignWT").Value)
         cTransItemSignVol = G_objService.SB_MyVal(rs.Fields("TransItemSignVol").Value)
+        rs.Close()
         Exit Function
 L0:
+        If Not rs Is Nothing Then rs.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
     End Function

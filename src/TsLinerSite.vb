@@ -298,7 +298,7 @@ ErrorHandle:
 		strSql = "Select * From TsLinerSite Where LinerSiteID = " & lKey
         objRs = G_objService.DB_ExecSelectSQL(strSql, False)
         ' When no row matches, this returns False and leaves the fields untouched.
-        If objRs.EOF Then Return False
+        If objRs.EOF Then objRs.Close() : Return False
 
 		LoadDataFromDB = True
 		lLinerSiteID = G_objService.SB_MyVal(objRs.Fields("LinerSiteID").Value) 
@@ -309,8 +309,10 @@ ErrorHandle:
 		cLinerSiteKM = G_objService.SB_MyVal(objRs.Fields("LinerSiteKM").Value) 
 		strLinerSiteNote = G_objService.SB_MyTrim(objRs.Fields("LinerSiteNote").Value) 
 
+		objRs.Close()
 		Exit Function
 ErrorHandle:
+		If Not objRs Is Nothing Then objRs.Close()
 		strErrorMsg = strErrorMsg & ErrorToString()
 		Return False
 	End Function

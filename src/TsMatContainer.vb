@@ -312,7 +312,7 @@ ErrorHandle:
 		strSql = "Select * From TsMatContainer Where MatContainerID = " & lKey
         objRs = G_objService.DB_ExecSelectSQL(strSql, False)
         ' When no row matches, this returns False and leaves the fields untouched.
-        If objRs.EOF Then Return False
+        If objRs.EOF Then objRs.Close() : Return False
 
 		LoadDataFromDB = True
 		lMatContainerID = G_objService.SB_MyVal(objRs.Fields("MatContainerID").Value) 
@@ -324,8 +324,10 @@ ErrorHandle:
 		lValidFlag = G_objService.SB_MyVal(objRs.Fields("ValidFlag").Value) 
 		lConditionType = G_objService.SB_MyVal(objRs.Fields("ConditionType").Value) 
 
+		objRs.Close()
 		Exit Function
 ErrorHandle:
+		If Not objRs Is Nothing Then objRs.Close()
 		strErrorMsg = strErrorMsg & ErrorToString()
 		Return False
 	End Function

@@ -368,6 +368,7 @@ L1:
         ' No row for the key returns False without adding an error text.
         If rsTemp.EOF Then
             LoadDataFromDB = False
+            rsTemp.Close()
             Exit Function
         Else
             LoadDataFromDB = True
@@ -385,8 +386,10 @@ L1:
         strMakingPersonNo = G_objService.SB_MyTrim(rsTemp.Fields("MakingPersonNo").Value)
         lValidFlag = G_objService.SB_MyVal(rsTemp.Fields("ValidFlag").Value)
         lDeleteFlag = G_objService.SB_MyVal(rsTemp.Fields("DeleteFlag").Value)
+        rsTemp.Close()
         Exit Function
 L0:
+        If Not rsTemp Is Nothing Then rsTemp.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         Return False
     End Function

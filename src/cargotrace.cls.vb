@@ -404,6 +404,7 @@ ErrorHandler:
         ' No matching row: report False so LoadFromDB clears the object.
         If rsData.EOF Then
             LoadDataFromDB = False
+            rsData.Close()
             Exit Function
         End If
         LoadDataFromDB = True
@@ -423,8 +424,10 @@ ErrorHandler:
         strMakingPersonNo = G_objService.SB_MyTrim(rsData.Fields("MakingPersonNo").Value)
         lTraceVisType = G_objService.SB_MyVal(rsData.Fields("TraceVisType").Value)
         lGPSFromType = G_objService.SB_MyVal(rsData.Fields("GPSFromType").Value)
+        rsData.Close()
         Exit Function
 ErrorHandler:
+        If Not rsData Is Nothing Then rsData.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
     End Function

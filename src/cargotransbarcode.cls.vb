@@ -277,6 +277,7 @@ ErrorHandler:
         rsData = G_objService.DB_ExecSelectSQL("Select * From TrkTransBarCode Where TrkTransBarCodeID = " & lKey, False)
         If rsData.EOF Then
             LoadDataFromDB = False
+            rsData.Close()
             Exit Function
         End If
         LoadDataFromDB = True
@@ -287,8 +288,10 @@ ErrorHandler:
         strMakingPersonNo = G_objService.SB_MyTrim(rsData.Fields("MakingPersonNo").Value)
         dtMakingDate = G_objService.DB_MyDate(rsData.Fields("MakingDate").Value)
         lTransFromType = G_objService.SB_MyVal(rsData.Fields("TransFromType").Value)
+        rsData.Close()
         Exit Function
 ErrorHandler:
+        If Not rsData Is Nothing Then rsData.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
     End Function

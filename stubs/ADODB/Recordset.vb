@@ -1,10 +1,10 @@
 ' Stand-in for ADO's Recordset, a Windows COM library that can't be had here. It holds the rows
 ' that AWSysBase.SysServer read into a System.Data.DataTable and gives the business objects the
-' two members they call: EOF and Fields(name).Value of the current (first) row.
+' members they call: EOF and Fields(name).Value of the current (first) row, and Close.
 
 ''' <summary>The rows of one query; the current row is the first, and EOF is True when there is none.</summary>
 Public Class Recordset
-    Private ReadOnly m_objTable As DataTable
+    Private m_objTable As DataTable
 
     Public Sub New(ByVal objTable As DataTable)
         m_objTable = objTable
@@ -21,6 +21,12 @@ Public Class Recordset
             Return New Field(m_objTable.Rows(0)(strName))
         End Get
     End Property
+
+    ''' <summary>Releases the rows; like ADO's, a closed recordset can't be read or closed again.</summary>
+    Public Sub Close()
+        m_objTable.Dispose()
+        m_objTable = Nothing
+    End Sub
 End Class
 
 ''' <summary>One column of the current row; Value is DBNull.Value for a Null.</summary>

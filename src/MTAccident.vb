@@ -554,7 +554,7 @@ L0:
         strSql = strSql & "Makingdate='" & Format(dtMakingdate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSql = strSql & "SectionNo='" & G_objService.SB_FormatSQLString(strSectionNo) & "',"
         strSql = strSql & "DepartmentNo='" & G_objService.SB_FormatSQLString(strDepartmentNo) & "',"
-        strSql = strSql & "AcdSysPoint=" & cAcdSysPoint & ","
+        strSql = strSql & "AcdSysPoint=" & Str(cAcdSysPoint) & ","
         strSql = strSql & "AccidentType=" & lAccidentType & ""
         ' Val takes the leading number of the key text, so "12" gives 12 and "" gives 0.
         strSql = strSql & " Where AccidentNo=" & Val(strAccidentNo)
@@ -605,7 +605,7 @@ L0:
         strSql = strSql & "'" & Format(dtMakingdate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strSectionNo) & "',"
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strDepartmentNo) & "',"
-        strSql = strSql & cAcdSysPoint & ","
+        strSql = strSql & Str(cAcdSysPoint) & ","
         strSql = strSql & lAccidentType & ""
         strSql = strSql & ")"
 

@@ -359,7 +359,7 @@ L0:
         ' Text values go through SB_FormatSQLString before they are quoted. Numbers are added
         ' without quotes.
         strSql = strSql & "CargoBarCode='" & G_objService.SB_FormatSQLString(strCargoBarCode) & "',"
-        strSql = strSql & "BCQty=" & cBCQty & ","
+        strSql = strSql & "BCQty=" & Str(cBCQty) & ","
         ' Dates use a 24-hour clock in the form yyyy-MM-dd HH:mm:ss. HH keeps afternoon times from
         ' being read as morning.
         strSql = strSql & "MakingDate='" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -393,7 +393,7 @@ L0:
         strSql = strSql & lOrderBillID & ","
         strSql = strSql & lTrkPalletDtlID & ","
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strCargoBarCode) & "',"
-        strSql = strSql & cBCQty & ","
+        strSql = strSql & Str(cBCQty) & ","
         strSql = strSql & "'" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
         strSql = strSql & lBCFlag & ","

@@ -445,10 +445,10 @@ L0:
 		strSQL = strSQL & "DriverCarTypeNo='" & G_objService.SB_FormatSQLString(strDriverCarTypeNo) & "',"		'司机车辆类型编号 DriverCarTypeNo
 		strSQL = strSQL & "DriverNote='" & G_objService.SB_FormatSQLString(strDriverNote) & "',"		'司机留言 DriverNote
 		strSQL = strSQL & "MakingWX='" & G_objService.SB_FormatSQLString(strMakingWX) & "',"		'制单人微信 MakingWX
-		' Decimals are written unquoted via CStr, so the text they produce goes straight into the
-		' statement.
-		strSQL = strSQL & "DriverLongitude=" & CStr(cDriverLongitude) & ","		'司机经度 DriverLongitude
-		strSQL = strSQL & "DriverLatitude=" & CStr(cDriverLatitude) & ","		'司机纬度 DriverLatitude
+		' Decimals are written unquoted via Str, whose text has a point whatever the culture, so it
+		' goes straight into the statement.
+		strSQL = strSQL & "DriverLongitude=" & Str(cDriverLongitude) & ","		'司机经度 DriverLongitude
+		strSQL = strSQL & "DriverLatitude=" & Str(cDriverLatitude) & ","		'司机纬度 DriverLatitude
 		strSQL = strSQL & "DriverLocation='" & G_objService.SB_FormatSQLString(strDriverLocation) & "'"		'司机地址 DriverLocation
 		' The row is chosen by the current TrkDriverID. Changing TrkDriverID does not mark the
 		' object Updated.
@@ -489,8 +489,8 @@ L0:
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strDriverCarTypeNo) & "',"		'司机车辆类型编号 DriverCarTypeNo
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strDriverNote) & "',"		'司机留言 DriverNote
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strMakingWX) & "',"		'制单人微信 MakingWX
-		strSQL = strSQL & CStr(cDriverLongitude) & ","		'司机经度 DriverLongitude
-		strSQL = strSQL & CStr(cDriverLatitude) & ","		'司机纬度 DriverLatitude
+		strSQL = strSQL & Str(cDriverLongitude) & ","		'司机经度 DriverLongitude
+		strSQL = strSQL & Str(cDriverLatitude) & ","		'司机纬度 DriverLatitude
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strDriverLocation) & "'"		'司机地址 DriverLocation
 		strSQL = strSQL & ")"
 

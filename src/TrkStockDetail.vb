@@ -763,21 +763,21 @@ L0:
 
         strSQL = strSQL & "StockCvtFlag=" & lStockCvtFlag & ","
 
-        strSQL = strSQL & "StockDtlPkgQty=" & cStockDtlPkgQty & ","
+        strSQL = strSQL & "StockDtlPkgQty=" & Str(cStockDtlPkgQty) & ","
 
-        strSQL = strSQL & "StockDtlQty=" & cStockDtlQty & ","
+        strSQL = strSQL & "StockDtlQty=" & Str(cStockDtlQty) & ","
 
-        strSQL = strSQL & "StockDtlWT=" & cStockDtlWT & ","
+        strSQL = strSQL & "StockDtlWT=" & Str(cStockDtlWT) & ","
 
-        strSQL = strSQL & "StockDtlVol=" & cStockDtlVol & ","
+        strSQL = strSQL & "StockDtlVol=" & Str(cStockDtlVol) & ","
 
-        strSQL = strSQL & "StockDtlPrePkgQty=" & cStockDtlPrePkgQty & ","
+        strSQL = strSQL & "StockDtlPrePkgQty=" & Str(cStockDtlPrePkgQty) & ","
 
-        strSQL = strSQL & "StockDtlPreQty=" & cStockDtlPreQty & ","
+        strSQL = strSQL & "StockDtlPreQty=" & Str(cStockDtlPreQty) & ","
 
-        strSQL = strSQL & "StockDtlPreWT=" & cStockDtlPreWT & ","
+        strSQL = strSQL & "StockDtlPreWT=" & Str(cStockDtlPreWT) & ","
 
-        strSQL = strSQL & "StockDtlPreVol=" & cStockDtlPreVol & ","
+        strSQL = strSQL & "StockDtlPreVol=" & Str(cStockDtlPreVol) & ","
 
         ' The date is written quoted with a 24-hour clock, the same format GetInsertSQL uses.
         strSQL = strSQL & "MakingDate='" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -788,17 +788,17 @@ L0:
 
         strSQL = strSQL & "FromStockDetailID=" & lFromStockDetailID & ","
 
-        strSQL = strSQL & "StockDtlBadQty=" & cStockDtlBadQty & ","
+        strSQL = strSQL & "StockDtlBadQty=" & Str(cStockDtlBadQty) & ","
 
-        strSQL = strSQL & "StockDtlBadWT=" & cStockDtlBadWT & ","
+        strSQL = strSQL & "StockDtlBadWT=" & Str(cStockDtlBadWT) & ","
 
-        strSQL = strSQL & "StockDtlBadVol=" & cStockDtlBadVol & ","
+        strSQL = strSQL & "StockDtlBadVol=" & Str(cStockDtlBadVol) & ","
 
-        strSQL = strSQL & "StickDtlSmallQty=" & cStickDtlSmallQty & ","
+        strSQL = strSQL & "StickDtlSmallQty=" & Str(cStickDtlSmallQty) & ","
 
-        strSQL = strSQL & "StockDtlSmallWT=" & cStockDtlSmallWT & ","
+        strSQL = strSQL & "StockDtlSmallWT=" & Str(cStockDtlSmallWT) & ","
 
-        strSQL = strSQL & "StockDtlSmallVol=" & cStockDtlSmallVol & ""
+        strSQL = strSQL & "StockDtlSmallVol=" & Str(cStockDtlSmallVol) & ""
 
         ' The ID is left out of the Set list, so an update never changes the key.
         strSQL = strSQL & " Where TrkStockDetailID=" & lTrkStockDetailID
@@ -881,21 +881,21 @@ L0:
 
         strSQL = strSQL & lStockCvtFlag & ","
 
-        strSQL = strSQL & cStockDtlPkgQty & ","
+        strSQL = strSQL & Str(cStockDtlPkgQty) & ","
 
-        strSQL = strSQL & cStockDtlQty & ","
+        strSQL = strSQL & Str(cStockDtlQty) & ","
 
-        strSQL = strSQL & cStockDtlWT & ","
+        strSQL = strSQL & Str(cStockDtlWT) & ","
 
-        strSQL = strSQL & cStockDtlVol & ","
+        strSQL = strSQL & Str(cStockDtlVol) & ","
 
-        strSQL = strSQL & cStockDtlPrePkgQty & ","
+        strSQL = strSQL & Str(cStockDtlPrePkgQty) & ","
 
-        strSQL = strSQL & cStockDtlPreQty & ","
+        strSQL = strSQL & Str(cStockDtlPreQty) & ","
 
-        strSQL = strSQL & cStockDtlPreWT & ","
+        strSQL = strSQL & Str(cStockDtlPreWT) & ","
 
-        strSQL = strSQL & cStockDtlPreVol & ","
+        strSQL = strSQL & Str(cStockDtlPreVol) & ","
 
         strSQL = strSQL & "'" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
 
@@ -903,17 +903,17 @@ L0:
 
         strSQL = strSQL & lFromStockDetailID & ","
 
-        strSQL = strSQL & cStockDtlBadQty & ","
+        strSQL = strSQL & Str(cStockDtlBadQty) & ","
 
-        strSQL = strSQL & cStockDtlBadWT & ","
+        strSQL = strSQL & Str(cStockDtlBadWT) & ","
 
-        strSQL = strSQL & cStockDtlBadVol & ","
+        strSQL = strSQL & Str(cStockDtlBadVol) & ","
 
-        strSQL = strSQL & cStickDtlSmallQty & ","
+        strSQL = strSQL & Str(cStickDtlSmallQty) & ","
 
-        strSQL = strSQL & cStockDtlSmallWT & ","
+        strSQL = strSQL & Str(cStockDtlSmallWT) & ","
 
-        strSQL = strSQL & cStockDtlSmallVol & ""
+        strSQL = strSQL & Str(cStockDtlSmallVol) & ""
 
         strSQL = strSQL & ")"
 

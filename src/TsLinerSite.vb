@@ -325,7 +325,7 @@ ErrorHandle:
 		strSql = strSql & "LinerSiteNo='" & G_objService.SB_FormatSQLString(strLinerSiteNo) & "',"
 		strSql = strSql & "LinerSiteIdx=" & lLinerSiteIdx & ","
 		strSql = strSql & "LinerSiteType=" & lLinerSiteType & ","
-		strSql = strSql & "LinerSiteKM=" & cLinerSiteKM & ","
+		strSql = strSql & "LinerSiteKM=" & Str(cLinerSiteKM) & ","
 		strSql = strSql & "LinerSiteNote='" & G_objService.SB_FormatSQLString(strLinerSiteNote) & "'"
 
 		' The target row is whatever LinerSiteID holds now. Setting LinerSiteID does not mark the
@@ -354,7 +354,7 @@ ErrorHandle:
 		strSql = strSql & "'" & G_objService.SB_FormatSQLString(strLinerSiteNo) & "',"
 		strSql = strSql & lLinerSiteIdx & ","
 		strSql = strSql & lLinerSiteType & ","
-		strSql = strSql & cLinerSiteKM & ","
+		strSql = strSql & Str(cLinerSiteKM) & ","
 		strSql = strSql & "'" & G_objService.SB_FormatSQLString(strLinerSiteNote) & "'"
 		strSql = strSql & ")"
 

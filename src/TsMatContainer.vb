@@ -342,7 +342,7 @@ ErrorHandle:
 		strSql = strSql & "MakingDate='" & Format(dtMakingDate,"yyyy-MM-dd HH:mm:ss") & "',"
 		strSql = strSql & "ContainerTypeNo='" & G_objService.SB_FormatSQLString(strContainerTypeNo) & "',"
 		strSql = strSql & "MaterialNo='" & G_objService.SB_FormatSQLString(strMaterialNo) & "',"
-		strSql = strSql & "ConQty=" & cConQty & ","
+		strSql = strSql & "ConQty=" & Str(cConQty) & ","
 		strSql = strSql & "ValidFlag=" & lValidFlag & ","
 		' This is the last column, so no comma comes before the Where clause.
 		strSql = strSql & "ConditionType=" & lConditionType & ""
@@ -374,7 +374,7 @@ ErrorHandle:
 		strSql = strSql & "'" & Format(dtMakingDate,"yyyy-MM-dd HH:mm:ss") & "',"
 		strSql = strSql & "'" & G_objService.SB_FormatSQLString(strContainerTypeNo) & "',"
 		strSql = strSql & "'" & G_objService.SB_FormatSQLString(strMaterialNo) & "',"
-		strSql = strSql & cConQty & ","
+		strSql = strSql & Str(cConQty) & ","
 		strSql = strSql & lValidFlag & ","
 		strSql = strSql & lConditionType & ""
 		strSql = strSql & ")"

@@ -62,6 +62,11 @@ Public Class SysServer
         Return strValue.Replace("\", "\\").Replace("'", "''")
     End Function
 
+    ''' <summary>The text of a number in SQL, with a point and a plain minus sign whatever the culture.</summary>
+    Public Function SB_FormatSQLNumber(ByVal vValue As Object) As String
+        Return Convert.ToString(vValue, CultureInfo.InvariantCulture)
+    End Function
+
     Public Function SB_MyTrim(ByVal vValue As Object) As String
         If vValue Is Nothing OrElse IsDBNull(vValue) Then Return ""
         Return Trim(CStr(vValue))

@@ -353,18 +353,18 @@ L0:
     Friend Function GetUpdateSQL() As String
         Dim strSql As String
         strSql = "Update TrkCargoBarCode Set "
-        strSql = strSql & "TrkCargoItemID=" & lTrkCargoItemID & ","
-        strSql = strSql & "OrderBillID=" & lOrderBillID & ","
-        strSql = strSql & "TrkPalletDtlID=" & lTrkPalletDtlID & ","
+        strSql = strSql & "TrkCargoItemID=" & G_objService.SB_FormatSQLNumber(lTrkCargoItemID) & ","
+        strSql = strSql & "OrderBillID=" & G_objService.SB_FormatSQLNumber(lOrderBillID) & ","
+        strSql = strSql & "TrkPalletDtlID=" & G_objService.SB_FormatSQLNumber(lTrkPalletDtlID) & ","
         ' Text values go through SB_FormatSQLString before they are quoted. Numbers are added
         ' without quotes.
         strSql = strSql & "CargoBarCode='" & G_objService.SB_FormatSQLString(strCargoBarCode) & "',"
-        strSql = strSql & "BCQty=" & Str(cBCQty) & ","
+        strSql = strSql & "BCQty=" & G_objService.SB_FormatSQLNumber(cBCQty) & ","
         ' Dates use a 24-hour clock in the form yyyy-MM-dd HH:mm:ss. HH keeps afternoon times from
         ' being read as morning.
         strSql = strSql & "MakingDate='" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSql = strSql & "MakingPersonNo='" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
-        strSql = strSql & "BCFlag=" & lBCFlag & ","
+        strSql = strSql & "BCFlag=" & G_objService.SB_FormatSQLNumber(lBCFlag) & ","
         strSql = strSql & "BCFlagDate='" & Format(dtBCFlagDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSql = strSql & "BCFlagPersonNo='" & G_objService.SB_FormatSQLString(strBCFlagPersonNo) & "'"
         strSql = strSql & " Where TrkCargoBarCodeID=" & lTrkCargoBarCodeID
@@ -389,14 +389,14 @@ L0:
         strSql = strSql & "BCFlagDate,"
         strSql = strSql & "BCFlagPersonNo"
         strSql = strSql & ") Values("
-        strSql = strSql & lTrkCargoItemID & ","
-        strSql = strSql & lOrderBillID & ","
-        strSql = strSql & lTrkPalletDtlID & ","
+        strSql = strSql & G_objService.SB_FormatSQLNumber(lTrkCargoItemID) & ","
+        strSql = strSql & G_objService.SB_FormatSQLNumber(lOrderBillID) & ","
+        strSql = strSql & G_objService.SB_FormatSQLNumber(lTrkPalletDtlID) & ","
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strCargoBarCode) & "',"
-        strSql = strSql & Str(cBCQty) & ","
+        strSql = strSql & G_objService.SB_FormatSQLNumber(cBCQty) & ","
         strSql = strSql & "'" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
-        strSql = strSql & lBCFlag & ","
+        strSql = strSql & G_objService.SB_FormatSQLNumber(lBCFlag) & ","
         strSql = strSql & "'" & Format(dtBCFlagDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strBCFlagPersonNo) & "'"
         strSql = strSql & ")"

@@ -432,9 +432,9 @@ L0:
 		Dim strSQL As String
 
 		strSQL = "Update TrkDriver Set "
-		strSQL = strSQL & "OrderBillID=" & CStr(lOrderBillID) & ","		'订单编号 OrderBillID
-		strSQL = strSQL & "TrkCarBillID=" & CStr(lTrkCarBillID) & ","		'车辆订单号 TrkCarBillID
-		strSQL = strSQL & "TrkTraceID=" & CStr(lTrkTraceID) & ","		'车货跟踪编号 TrkTraceID
+		strSQL = strSQL & "OrderBillID=" & G_objService.SB_FormatSQLNumber(lOrderBillID) & ","		'订单编号 OrderBillID
+		strSQL = strSQL & "TrkCarBillID=" & G_objService.SB_FormatSQLNumber(lTrkCarBillID) & ","		'车辆订单号 TrkCarBillID
+		strSQL = strSQL & "TrkTraceID=" & G_objService.SB_FormatSQLNumber(lTrkTraceID) & ","		'车货跟踪编号 TrkTraceID
 		' Fixed 24-hour layout, for example 2021-03-05 14:07:09. This must match the insert
 		' statement.
 		strSQL = strSQL & "MakingDate='" & Format(dtMakingDate,"yyyy-MM-dd HH:mm:ss") & "',"		'制单日期 MakingDate
@@ -445,10 +445,10 @@ L0:
 		strSQL = strSQL & "DriverCarTypeNo='" & G_objService.SB_FormatSQLString(strDriverCarTypeNo) & "',"		'司机车辆类型编号 DriverCarTypeNo
 		strSQL = strSQL & "DriverNote='" & G_objService.SB_FormatSQLString(strDriverNote) & "',"		'司机留言 DriverNote
 		strSQL = strSQL & "MakingWX='" & G_objService.SB_FormatSQLString(strMakingWX) & "',"		'制单人微信 MakingWX
-		' Decimals are written unquoted via Str, whose text has a point whatever the culture, so it
-		' goes straight into the statement.
-		strSQL = strSQL & "DriverLongitude=" & Str(cDriverLongitude) & ","		'司机经度 DriverLongitude
-		strSQL = strSQL & "DriverLatitude=" & Str(cDriverLatitude) & ","		'司机纬度 DriverLatitude
+		' Decimals are written unquoted via SB_FormatSQLNumber, whose text has a point and a plain
+		' minus sign whatever the culture, so it goes straight into the statement.
+		strSQL = strSQL & "DriverLongitude=" & G_objService.SB_FormatSQLNumber(cDriverLongitude) & ","		'司机经度 DriverLongitude
+		strSQL = strSQL & "DriverLatitude=" & G_objService.SB_FormatSQLNumber(cDriverLatitude) & ","		'司机纬度 DriverLatitude
 		strSQL = strSQL & "DriverLocation='" & G_objService.SB_FormatSQLString(strDriverLocation) & "'"		'司机地址 DriverLocation
 		' The row is chosen by the current TrkDriverID. Changing TrkDriverID does not mark the
 		' object Updated.
@@ -478,9 +478,9 @@ L0:
 		strSQL = strSQL & "DriverLatitude,"		'司机纬度 DriverLatitude
 		strSQL = strSQL & "DriverLocation"		'司机地址 DriverLocation
 		strSQL = strSQL & ") Values("
-		strSQL = strSQL & CStr(lOrderBillID) & ","		'订单编号 OrderBillID
-		strSQL = strSQL & CStr(lTrkCarBillID) & ","		'车辆订单号 TrkCarBillID
-		strSQL = strSQL & CStr(lTrkTraceID) & ","		'车货跟踪编号 TrkTraceID
+		strSQL = strSQL & G_objService.SB_FormatSQLNumber(lOrderBillID) & ","		'订单编号 OrderBillID
+		strSQL = strSQL & G_objService.SB_FormatSQLNumber(lTrkCarBillID) & ","		'车辆订单号 TrkCarBillID
+		strSQL = strSQL & G_objService.SB_FormatSQLNumber(lTrkTraceID) & ","		'车货跟踪编号 TrkTraceID
 		strSQL = strSQL & "'" & Format(dtMakingDate,"yyyy-MM-dd HH:mm:ss") & "',"		'制单日期 MakingDate
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"		'制单人 MakingPersonNo
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strDriverName) & "',"		'司机姓名 DriverName
@@ -489,8 +489,8 @@ L0:
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strDriverCarTypeNo) & "',"		'司机车辆类型编号 DriverCarTypeNo
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strDriverNote) & "',"		'司机留言 DriverNote
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strMakingWX) & "',"		'制单人微信 MakingWX
-		strSQL = strSQL & Str(cDriverLongitude) & ","		'司机经度 DriverLongitude
-		strSQL = strSQL & Str(cDriverLatitude) & ","		'司机纬度 DriverLatitude
+		strSQL = strSQL & G_objService.SB_FormatSQLNumber(cDriverLongitude) & ","		'司机经度 DriverLongitude
+		strSQL = strSQL & G_objService.SB_FormatSQLNumber(cDriverLatitude) & ","		'司机纬度 DriverLatitude
 		strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strDriverLocation) & "'"		'司机地址 DriverLocation
 		strSQL = strSQL & ")"
 

@@ -458,9 +458,9 @@ ErrorHandler:
         Dim strSQL As String
 
         strSQL = "Update TrkStockBarCode Set "
-        strSQL = strSQL & "TrkStockDetailID=" & lTrkStockDetailID & ","
-        strSQL = strSQL & "TrkCargoBarCodeID=" & lTrkCargoBarCodeID & ","
-        strSQL = strSQL & "StkBCStatus=" & lStkBCStatus & ","
+        strSQL = strSQL & "TrkStockDetailID=" & G_objService.SB_FormatSQLNumber(lTrkStockDetailID) & ","
+        strSQL = strSQL & "TrkCargoBarCodeID=" & G_objService.SB_FormatSQLNumber(lTrkCargoBarCodeID) & ","
+        strSQL = strSQL & "StkBCStatus=" & G_objService.SB_FormatSQLNumber(lStkBCStatus) & ","
         ' Dates are written as text in yyyy-MM-dd HH:mm:ss form, for example 1900-01-01
         ' 00:00:00 for the default.
         strSQL = strSQL & "MakingDate='" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -494,9 +494,9 @@ ErrorHandler:
         strSQL = strSQL & "OutPersonNo"
         strSQL = strSQL & ") Values("
         ' The values must stay in the same order as the column list above.
-        strSQL = strSQL & lTrkStockDetailID & ","
-        strSQL = strSQL & lTrkCargoBarCodeID & ","
-        strSQL = strSQL & lStkBCStatus & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lTrkStockDetailID) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lTrkCargoBarCodeID) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lStkBCStatus) & ","
         strSQL = strSQL & "'" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
         strSQL = strSQL & "'" & Format(dtOutDate, "yyyy-MM-dd HH:mm:ss") & "',"

@@ -749,35 +749,35 @@ L0:
         Dim strSQL As String
         strSQL = "Update TrkStockDetail Set "
 
-        strSQL = strSQL & "TrkTransItemID=" & lTrkTransItemID & ","
+        strSQL = strSQL & "TrkTransItemID=" & G_objService.SB_FormatSQLNumber(lTrkTransItemID) & ","
 
-        strSQL = strSQL & "TrkCargoItemID=" & lTrkCargoItemID & ","
+        strSQL = strSQL & "TrkCargoItemID=" & G_objService.SB_FormatSQLNumber(lTrkCargoItemID) & ","
 
-        strSQL = strSQL & "TrkStockItemID=" & lTrkStockItemID & ","
+        strSQL = strSQL & "TrkStockItemID=" & G_objService.SB_FormatSQLNumber(lTrkStockItemID) & ","
 
-        strSQL = strSQL & "TrkStockID=" & lTrkStockID & ","
+        strSQL = strSQL & "TrkStockID=" & G_objService.SB_FormatSQLNumber(lTrkStockID) & ","
 
-        strSQL = strSQL & "StockDtlInOutType=" & lStockDtlInOutType & ","
+        strSQL = strSQL & "StockDtlInOutType=" & G_objService.SB_FormatSQLNumber(lStockDtlInOutType) & ","
 
-        strSQL = strSQL & "StockDtlType=" & lStockDtlType & ","
+        strSQL = strSQL & "StockDtlType=" & G_objService.SB_FormatSQLNumber(lStockDtlType) & ","
 
-        strSQL = strSQL & "StockCvtFlag=" & lStockCvtFlag & ","
+        strSQL = strSQL & "StockCvtFlag=" & G_objService.SB_FormatSQLNumber(lStockCvtFlag) & ","
 
-        strSQL = strSQL & "StockDtlPkgQty=" & Str(cStockDtlPkgQty) & ","
+        strSQL = strSQL & "StockDtlPkgQty=" & G_objService.SB_FormatSQLNumber(cStockDtlPkgQty) & ","
 
-        strSQL = strSQL & "StockDtlQty=" & Str(cStockDtlQty) & ","
+        strSQL = strSQL & "StockDtlQty=" & G_objService.SB_FormatSQLNumber(cStockDtlQty) & ","
 
-        strSQL = strSQL & "StockDtlWT=" & Str(cStockDtlWT) & ","
+        strSQL = strSQL & "StockDtlWT=" & G_objService.SB_FormatSQLNumber(cStockDtlWT) & ","
 
-        strSQL = strSQL & "StockDtlVol=" & Str(cStockDtlVol) & ","
+        strSQL = strSQL & "StockDtlVol=" & G_objService.SB_FormatSQLNumber(cStockDtlVol) & ","
 
-        strSQL = strSQL & "StockDtlPrePkgQty=" & Str(cStockDtlPrePkgQty) & ","
+        strSQL = strSQL & "StockDtlPrePkgQty=" & G_objService.SB_FormatSQLNumber(cStockDtlPrePkgQty) & ","
 
-        strSQL = strSQL & "StockDtlPreQty=" & Str(cStockDtlPreQty) & ","
+        strSQL = strSQL & "StockDtlPreQty=" & G_objService.SB_FormatSQLNumber(cStockDtlPreQty) & ","
 
-        strSQL = strSQL & "StockDtlPreWT=" & Str(cStockDtlPreWT) & ","
+        strSQL = strSQL & "StockDtlPreWT=" & G_objService.SB_FormatSQLNumber(cStockDtlPreWT) & ","
 
-        strSQL = strSQL & "StockDtlPreVol=" & Str(cStockDtlPreVol) & ","
+        strSQL = strSQL & "StockDtlPreVol=" & G_objService.SB_FormatSQLNumber(cStockDtlPreVol) & ","
 
         ' The date is written quoted with a 24-hour clock, the same format GetInsertSQL uses.
         strSQL = strSQL & "MakingDate='" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
@@ -786,19 +786,19 @@ L0:
         ' SB_FormatSQLString before being quoted.
         strSQL = strSQL & "MakingPersonNo='" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
 
-        strSQL = strSQL & "FromStockDetailID=" & lFromStockDetailID & ","
+        strSQL = strSQL & "FromStockDetailID=" & G_objService.SB_FormatSQLNumber(lFromStockDetailID) & ","
 
-        strSQL = strSQL & "StockDtlBadQty=" & Str(cStockDtlBadQty) & ","
+        strSQL = strSQL & "StockDtlBadQty=" & G_objService.SB_FormatSQLNumber(cStockDtlBadQty) & ","
 
-        strSQL = strSQL & "StockDtlBadWT=" & Str(cStockDtlBadWT) & ","
+        strSQL = strSQL & "StockDtlBadWT=" & G_objService.SB_FormatSQLNumber(cStockDtlBadWT) & ","
 
-        strSQL = strSQL & "StockDtlBadVol=" & Str(cStockDtlBadVol) & ","
+        strSQL = strSQL & "StockDtlBadVol=" & G_objService.SB_FormatSQLNumber(cStockDtlBadVol) & ","
 
-        strSQL = strSQL & "StickDtlSmallQty=" & Str(cStickDtlSmallQty) & ","
+        strSQL = strSQL & "StickDtlSmallQty=" & G_objService.SB_FormatSQLNumber(cStickDtlSmallQty) & ","
 
-        strSQL = strSQL & "StockDtlSmallWT=" & Str(cStockDtlSmallWT) & ","
+        strSQL = strSQL & "StockDtlSmallWT=" & G_objService.SB_FormatSQLNumber(cStockDtlSmallWT) & ","
 
-        strSQL = strSQL & "StockDtlSmallVol=" & Str(cStockDtlSmallVol) & ""
+        strSQL = strSQL & "StockDtlSmallVol=" & G_objService.SB_FormatSQLNumber(cStockDtlSmallVol) & ""
 
         ' The ID is left out of the Set list, so an update never changes the key.
         strSQL = strSQL & " Where TrkStockDetailID=" & lTrkStockDetailID
@@ -867,53 +867,53 @@ L0:
 
         strSQL = strSQL & ") Values("
 
-        strSQL = strSQL & lTrkTransItemID & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lTrkTransItemID) & ","
 
-        strSQL = strSQL & lTrkCargoItemID & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lTrkCargoItemID) & ","
 
-        strSQL = strSQL & lTrkStockItemID & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lTrkStockItemID) & ","
 
-        strSQL = strSQL & lTrkStockID & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lTrkStockID) & ","
 
-        strSQL = strSQL & lStockDtlInOutType & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lStockDtlInOutType) & ","
 
-        strSQL = strSQL & lStockDtlType & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lStockDtlType) & ","
 
-        strSQL = strSQL & lStockCvtFlag & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lStockCvtFlag) & ","
 
-        strSQL = strSQL & Str(cStockDtlPkgQty) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlPkgQty) & ","
 
-        strSQL = strSQL & Str(cStockDtlQty) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlQty) & ","
 
-        strSQL = strSQL & Str(cStockDtlWT) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlWT) & ","
 
-        strSQL = strSQL & Str(cStockDtlVol) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlVol) & ","
 
-        strSQL = strSQL & Str(cStockDtlPrePkgQty) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlPrePkgQty) & ","
 
-        strSQL = strSQL & Str(cStockDtlPreQty) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlPreQty) & ","
 
-        strSQL = strSQL & Str(cStockDtlPreWT) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlPreWT) & ","
 
-        strSQL = strSQL & Str(cStockDtlPreVol) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlPreVol) & ","
 
         strSQL = strSQL & "'" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
 
         strSQL = strSQL & "'" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
 
-        strSQL = strSQL & lFromStockDetailID & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(lFromStockDetailID) & ","
 
-        strSQL = strSQL & Str(cStockDtlBadQty) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlBadQty) & ","
 
-        strSQL = strSQL & Str(cStockDtlBadWT) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlBadWT) & ","
 
-        strSQL = strSQL & Str(cStockDtlBadVol) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlBadVol) & ","
 
-        strSQL = strSQL & Str(cStickDtlSmallQty) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStickDtlSmallQty) & ","
 
-        strSQL = strSQL & Str(cStockDtlSmallWT) & ","
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlSmallWT) & ","
 
-        strSQL = strSQL & Str(cStockDtlSmallVol) & ""
+        strSQL = strSQL & G_objService.SB_FormatSQLNumber(cStockDtlSmallVol) & ""
 
         strSQL = strSQL & ")"
 

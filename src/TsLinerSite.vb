@@ -323,9 +323,9 @@ ErrorHandle:
 		strSql = "Update TsLinerSite Set "
 		strSql = strSql & "LinerNo='" & G_objService.SB_FormatSQLString(strLinerNo) & "',"
 		strSql = strSql & "LinerSiteNo='" & G_objService.SB_FormatSQLString(strLinerSiteNo) & "',"
-		strSql = strSql & "LinerSiteIdx=" & lLinerSiteIdx & ","
-		strSql = strSql & "LinerSiteType=" & lLinerSiteType & ","
-		strSql = strSql & "LinerSiteKM=" & Str(cLinerSiteKM) & ","
+		strSql = strSql & "LinerSiteIdx=" & G_objService.SB_FormatSQLNumber(lLinerSiteIdx) & ","
+		strSql = strSql & "LinerSiteType=" & G_objService.SB_FormatSQLNumber(lLinerSiteType) & ","
+		strSql = strSql & "LinerSiteKM=" & G_objService.SB_FormatSQLNumber(cLinerSiteKM) & ","
 		strSql = strSql & "LinerSiteNote='" & G_objService.SB_FormatSQLString(strLinerSiteNote) & "'"
 
 		' The target row is whatever LinerSiteID holds now. Setting LinerSiteID does not mark the
@@ -352,9 +352,9 @@ ErrorHandle:
 		strSql = strSql & ") Values("
 		strSql = strSql & "'" & G_objService.SB_FormatSQLString(strLinerNo) & "',"
 		strSql = strSql & "'" & G_objService.SB_FormatSQLString(strLinerSiteNo) & "',"
-		strSql = strSql & lLinerSiteIdx & ","
-		strSql = strSql & lLinerSiteType & ","
-		strSql = strSql & Str(cLinerSiteKM) & ","
+		strSql = strSql & G_objService.SB_FormatSQLNumber(lLinerSiteIdx) & ","
+		strSql = strSql & G_objService.SB_FormatSQLNumber(lLinerSiteType) & ","
+		strSql = strSql & G_objService.SB_FormatSQLNumber(cLinerSiteKM) & ","
 		strSql = strSql & "'" & G_objService.SB_FormatSQLString(strLinerSiteNote) & "'"
 		strSql = strSql & ")"
 

@@ -342,10 +342,10 @@ ErrorHandle:
 		strSql = strSql & "MakingDate='" & Format(dtMakingDate,"yyyy-MM-dd HH:mm:ss") & "',"
 		strSql = strSql & "ContainerTypeNo='" & G_objService.SB_FormatSQLString(strContainerTypeNo) & "',"
 		strSql = strSql & "MaterialNo='" & G_objService.SB_FormatSQLString(strMaterialNo) & "',"
-		strSql = strSql & "ConQty=" & Str(cConQty) & ","
-		strSql = strSql & "ValidFlag=" & lValidFlag & ","
+		strSql = strSql & "ConQty=" & G_objService.SB_FormatSQLNumber(cConQty) & ","
+		strSql = strSql & "ValidFlag=" & G_objService.SB_FormatSQLNumber(lValidFlag) & ","
 		' This is the last column, so no comma comes before the Where clause.
-		strSql = strSql & "ConditionType=" & lConditionType & ""
+		strSql = strSql & "ConditionType=" & G_objService.SB_FormatSQLNumber(lConditionType) & ""
 
 		' The target row is whatever MatContainerID holds now. Setting MatContainerID does not
 		' mark the record as changed.
@@ -374,9 +374,9 @@ ErrorHandle:
 		strSql = strSql & "'" & Format(dtMakingDate,"yyyy-MM-dd HH:mm:ss") & "',"
 		strSql = strSql & "'" & G_objService.SB_FormatSQLString(strContainerTypeNo) & "',"
 		strSql = strSql & "'" & G_objService.SB_FormatSQLString(strMaterialNo) & "',"
-		strSql = strSql & Str(cConQty) & ","
-		strSql = strSql & lValidFlag & ","
-		strSql = strSql & lConditionType & ""
+		strSql = strSql & G_objService.SB_FormatSQLNumber(cConQty) & ","
+		strSql = strSql & G_objService.SB_FormatSQLNumber(lValidFlag) & ","
+		strSql = strSql & G_objService.SB_FormatSQLNumber(lConditionType) & ""
 		strSql = strSql & ")"
 
 		Return strSql

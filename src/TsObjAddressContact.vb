@@ -401,19 +401,19 @@ L0:
         ' The key column is written back with its own value. The row is found only through the
         ' Where clause.
         strSQL = strSQL & "TsObjAddressContactID='" & G_objService.SB_FormatSQLString(lTsObjAddressContactID) & "',"
-        strSQL = strSQL & "TsObjAddressID='" & G_objService.SB_FormatSQLString(lTsObjAddressID) & "',"
+        strSQL = strSQL & "TsObjAddressID='" & G_objService.SB_FormatSQLNumber(lTsObjAddressID) & "',"
         strSQL = strSQL & "ContactNo='" & G_objService.SB_FormatSQLString(strContactNo) & "',"
         strSQL = strSQL & "ContactName='" & G_objService.SB_FormatSQLString(strContactName) & "',"
         strSQL = strSQL & "ContactTel='" & G_objService.SB_FormatSQLString(strContactTel) & "',"
         strSQL = strSQL & "ContactMail='" & G_objService.SB_FormatSQLString(strContactMail) & "',"
         strSQL = strSQL & "ContactMobile='" & G_objService.SB_FormatSQLString(strContactMobile) & "',"
-        strSQL = strSQL & "ContactType='" & G_objService.SB_FormatSQLString(lContactType) & "',"
+        strSQL = strSQL & "ContactType='" & G_objService.SB_FormatSQLNumber(lContactType) & "',"
         ' The date is formatted explicitly with a 24-hour clock, so any fraction of a second is
         ' dropped.
         strSQL = strSQL & "MakingDate='" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSQL = strSQL & "MakingPersonNo='" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
-        strSQL = strSQL & "ValidFlag='" & G_objService.SB_FormatSQLString(lValidFlag) & "',"
-        strSQL = strSQL & "DeleteFlag='" & G_objService.SB_FormatSQLString(lDeleteFlag) & "'"
+        strSQL = strSQL & "ValidFlag='" & G_objService.SB_FormatSQLNumber(lValidFlag) & "',"
+        strSQL = strSQL & "DeleteFlag='" & G_objService.SB_FormatSQLNumber(lDeleteFlag) & "'"
         ' The key is not quoted here, unlike the values in the Set list.
         strSQL = strSQL & " Where " & "TsObjAddressContactID=" & lTsObjAddressContactID
 
@@ -440,17 +440,17 @@ L0:
         strSQLFields = strSQLFields & "MakingPersonNo,"
         strSQLFields = strSQLFields & "ValidFlag,"
         strSQLFields = strSQLFields & "DeleteFlag"
-        strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(lTsObjAddressID) & "',"
+        strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLNumber(lTsObjAddressID) & "',"
         strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(strContactNo) & "',"
         strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(strContactName) & "',"
         strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(strContactTel) & "',"
         strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(strContactMail) & "',"
         strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(strContactMobile) & "',"
-        strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(lContactType) & "',"
+        strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLNumber(lContactType) & "',"
         strSQLValues = strSQLValues & "'" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
         strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
-        strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(lValidFlag) & "',"
-        strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLString(lDeleteFlag) & "'"
+        strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLNumber(lValidFlag) & "',"
+        strSQLValues = strSQLValues & "'" & G_objService.SB_FormatSQLNumber(lDeleteFlag) & "'"
         strSQL = strSQL & strSQLFields & ") Values(" & strSQLValues & ")"
 
         Return strSQL

@@ -303,12 +303,12 @@ ErrorHandler:
     Friend Function GetUpdateSQL() As String
         Dim strSql As String
         strSql = "Update TrkTransBarCode Set "
-        strSql = strSql & "TrkTransItemID=" & lTrkTransItemID & ","
-        strSql = strSql & "TrkCargoBarCodeID=" & lTrkCargoBarCodeID & ","
-        strSql = strSql & "TrkStockBarCodeID=" & lTrkStockBarCodeID & ","
+        strSql = strSql & "TrkTransItemID=" & G_objService.SB_FormatSQLNumber(lTrkTransItemID) & ","
+        strSql = strSql & "TrkCargoBarCodeID=" & G_objService.SB_FormatSQLNumber(lTrkCargoBarCodeID) & ","
+        strSql = strSql & "TrkStockBarCodeID=" & G_objService.SB_FormatSQLNumber(lTrkStockBarCodeID) & ","
         strSql = strSql & "MakingPersonNo='" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
         strSql = strSql & "MakingDate='" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
-        strSql = strSql & "TransFromType=" & lTransFromType & ""
+        strSql = strSql & "TransFromType=" & G_objService.SB_FormatSQLNumber(lTransFromType) & ""
         strSql = strSql & " Where TrkTransBarCodeID=" & lTrkTransBarCodeID
         GetUpdateSQL = strSql
     End Function
@@ -327,12 +327,12 @@ ErrorHandler:
         strSql = strSql & "MakingDate,"
         strSql = strSql & "TransFromType"
         strSql = strSql & ") Values("
-        strSql = strSql & lTrkTransItemID & ","
-        strSql = strSql & lTrkCargoBarCodeID & ","
-        strSql = strSql & lTrkStockBarCodeID & ","
+        strSql = strSql & G_objService.SB_FormatSQLNumber(lTrkTransItemID) & ","
+        strSql = strSql & G_objService.SB_FormatSQLNumber(lTrkCargoBarCodeID) & ","
+        strSql = strSql & G_objService.SB_FormatSQLNumber(lTrkStockBarCodeID) & ","
         strSql = strSql & "'" & G_objService.SB_FormatSQLString(strMakingPersonNo) & "',"
         strSql = strSql & "'" & Format(dtMakingDate, "yyyy-MM-dd HH:mm:ss") & "',"
-        strSql = strSql & lTransFromType & ""
+        strSql = strSql & G_objService.SB_FormatSQLNumber(lTransFromType) & ""
         strSql = strSql & ")"
         GetInsertSQL = strSql
     End Function

@@ -80,7 +80,11 @@ Public Module RoundTrip
         Assert.Equal(vKey, keyOf(objLoaded))
         AssertSameColumns(objNew, objLoaded, strKey)
 
-        Fill(objLoaded, strKey, 2)
+        ' The update and the copies run under a culture that writes a decimal comma and a minus
+        ' sign of its own, with negative numbers.
+        Dim objCulture As CultureInfo = CultureInfo.CurrentCulture
+        CultureInfo.CurrentCulture = CultureInfo.GetCultureInfo("fi-FI")
+        Fill(objLoaded, strKey, -2)
         Assert.True(objLoaded.SaveToDB(), objLoaded.ErrorMessage)
         Dim objUpdated As Object = Connected(objService, objNew)
         Assert.True(objUpdated.LoadFromDB(vKey), objUpdated.ErrorMessage)
@@ -107,6 +111,7 @@ Public Module RoundTrip
 
         Assert.True(objCopied.Delete(vKey), objCopied.ErrorMessage)
         Assert.False(Connected(objService, objNew).LoadFromDB(vKey))
+        CultureInfo.CurrentCulture = objCulture
         Return vCopyKey
     End Function
 End Module

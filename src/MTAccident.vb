@@ -3,8 +3,8 @@ Option Explicit On
 Imports VB = Microsoft.VisualBasic
 Imports AWSysBase.SysConst
 ''' <summary>
-''' Holds one MTAccident row and tracks edits through ObjStatus: New is inserted, Modify is updated
-''' and Stored needs no write. Database methods return False on failure and append the reason to
+''' Holds one MTAccident row and tracks edits through ObjStatus: New is inserted, Changed is updated
+''' and Loaded needs no write. Database methods return False on failure and append the reason to
 ''' ErrorMessage.
 ''' </summary>
 Public Class MTAccident
@@ -59,7 +59,7 @@ Public Class MTAccident
             ObjStatus = lObjStatus
         End Get
         Set(ByVal value As AWSysBase.SysConst.SysObjStatusConstants)
-            ' Assigning ObjStatus bypasses ChangeObjStatus. Setting Modify forces an UPDATE on the
+            ' Assigning ObjStatus bypasses ChangeObjStatus. Setting Changed forces an UPDATE on the
             ' next SaveToDB, and setting New forces an INSERT.
             If lObjStatus <> value Then
                 lObjStatus = value
@@ -85,7 +85,7 @@ Public Class MTAccident
         End Get
         Set(ByVal Value As String)
             ' This setter does not call ChangeObjStatus, and GetUpdateSQL never writes AccidentNo.
-            ' Changing it on a Stored object only changes which row later calls address.
+            ' Changing it on a Loaded object only changes which row later calls address.
             strAccidentNo = Value
         End Set
     End Property
@@ -96,7 +96,7 @@ Public Class MTAccident
         End Get
         Set(ByVal Value As String)
             ' Every data setter marks a change only when the value really differs. Assigning the
-            ' same value keeps a Stored object Stored, and SaveToDB then sends no UPDATE.
+            ' same value keeps a Loaded object Loaded, and SaveToDB then sends no UPDATE.
             If strAcdNameC <> Value Then
                 strAcdNameC = Value
                 Call ChangeObjStatus()
@@ -322,7 +322,7 @@ Public Class MTAccident
         End If
         ' Reached only after a successful read. On the no-connection path the status and fields
         ' stay as they were.
-        lObjStatus = SysObjStatusConstants.SysObjStatus_Stored
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
         Exit Function
 L1:
 
@@ -350,17 +350,17 @@ L1:
             CopyFromDB = False
         '读同一行记录入点
         ElseIf lKey = strAccidentNo _
-            And lObjStatus = SysObjStatusConstants.SysObjStatus_Stored Then
+            And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded Then
 
             '已经有数据在对象，不需要读数据
             strAccidentNo = -1
-            lObjStatus = SysObjStatusConstants.SysObjStatus_New
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         ElseIf LoadFromDB(lKey) = True Then
             ' After a copy the key is "-1", so Delete or LoadFromDB with no argument is refused
             ' until SaveToDB assigns a new key.
             strAccidentNo = -1
-            lObjStatus = SysObjStatusConstants.SysObjStatus_New
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         Else
             CopyFromDB = False
@@ -383,14 +383,14 @@ L1:
 
             '检查对象状态
             Select Case lObjStatus
-                Case SysObjStatusConstants.SysObjStatus_New
+                Case SysObjStatusConstants.SysObjStatusNew
                     strSql = GetInsertSQL()
 
                     ' The value returned by DB_GetInsertID becomes the key. Anything not above 0
                     ' counts as a failed insert.
                     strAccidentNo = G_objService.DB_GetInsertID(strSql, False)
                     If strAccidentNo > 0 Then
-                        lObjStatus = SysObjStatusConstants.SysObjStatus_Stored
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         '新增毋入错误的处理
@@ -398,10 +398,10 @@ L1:
                         GoTo L2
                     End If
 
-                Case SysObjStatusConstants.SysObjStatus_Modify
+                Case SysObjStatusConstants.SysObjStatusChanged
                     strSql = GetUpdateSQL
                     If G_objService.DB_ExecUpdateSQL(strSql, False) = True Then
-                        lObjStatus = SysObjStatusConstants.SysObjStatus_Stored
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
@@ -409,7 +409,7 @@ L1:
                     End If
                 ' Nothing changed since the last load or save, so no SQL is sent and the call
                 ' succeeds.
-                Case SysObjStatusConstants.SysObjStatus_Stored
+                Case SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
                 ' Deleted or any other status is rejected without touching the database.
                 Case Else '无效状态
@@ -457,7 +457,7 @@ L2:
 
                 ' Status goes to New, and ClearData below empties every field, even when lKey
                 ' named a different row than the one held here.
-                lObjStatus = SysObjStatusConstants.SysObjStatus_New
+                lObjStatus = SysObjStatusConstants.SysObjStatusNew
 
                 Delete = True
             Else
@@ -620,7 +620,7 @@ L0:
 
         ' Clearing always returns the object to New, so a later SaveToDB inserts rather than
         ' updates.
-        lObjStatus = SysObjStatusConstants.SysObjStatus_New
+        lObjStatus = SysObjStatusConstants.SysObjStatusNew
 
         ' -1 is the "no key" that LoadFromDB, CopyFromDB and Delete test with < 0.
         strAccidentNo = -1
@@ -659,16 +659,16 @@ L0:
     '********************************************************************************
     Private Sub ChangeObjStatus()
 
-        ' Only Stored moves to Modify, so a loaded row is updated on the next save. New stays New,
+        ' Only Loaded moves to Changed, so a loaded row is updated on the next save. New stays New,
         ' so it is still inserted, and Deleted stays Deleted, which SaveToDB rejects.
         Select Case lObjStatus
-            Case SysObjStatusConstants.SysObjStatus_New
+            Case SysObjStatusConstants.SysObjStatusNew
                 '新增状态不改
-            Case SysObjStatusConstants.SysObjStatus_Modify
+            Case SysObjStatusConstants.SysObjStatusChanged
                 '已改状态不用再改
-            Case SysObjStatusConstants.SysObjStatus_Stored
-                lObjStatus = SysObjStatusConstants.SysObjStatus_Modify
-            Case SysObjStatusConstants.SysObjStatus_Deleted
+            Case SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusDeleted
                 '已删除状态不改
         End Select
 

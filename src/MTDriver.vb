@@ -454,7 +454,7 @@ Public Class MTDriver
         ' This line is reached only after a row has been found and read. The loaded state must
         ' be set here, after LoadDataFromDB, because edits made before loading do not move a
         ' new record to changed.
-        lObjStatus = SysConst.SysObjStatusConstants.sodsLoaded
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
 
         Return bCheck
 
@@ -475,9 +475,9 @@ L1:
         ' When this key is already loaded, no query is run: the object is only marked new and its
         ' DriverNo is blanked as after a reload. A record in the changed state takes the reload
         ' path instead, which discards its unsaved edits.
-        If strKey = strDriverNo And lObjStatus = SysConst.SysObjStatusConstants.sodsLoaded Then
+        If strKey = strDriverNo And lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded Then
             strDriverNo = ""
-            lObjStatus = SysConst.SysObjStatusConstants.sodsNew
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         End If
 
@@ -485,7 +485,7 @@ L1:
         ' must be given a new one before it is saved as an insert.
         If LoadFromDB(strKey) Then
             strDriverNo = ""
-            lObjStatus = SysConst.SysObjStatusConstants.sodsNew
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         Else
             Return False
@@ -506,27 +506,27 @@ L1:
 
         If G_objService.DB_IsConnect Then
             Select Case lObjStatus
-                Case SysConst.SysObjStatusConstants.sodsNew
+                Case SysConst.SysObjStatusConstants.SysObjStatusNew
                     strSQL = GetInsertSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                        lObjStatus = SysConst.SysObjStatusConstants.sodsLoaded
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
 
-                Case SysConst.SysObjStatusConstants.sodsChange
+                Case SysConst.SysObjStatusConstants.SysObjStatusChanged
                     strSQL = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                        lObjStatus = SysConst.SysObjStatusConstants.sodsLoaded
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
 
-                Case SysConst.SysObjStatusConstants.sodsLoaded
+                Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
                     Return True
 
                 ' This branch covers any state other than new, changed or loaded. Nothing is
@@ -565,7 +565,7 @@ L2:
         If G_objService.DB_IsConnect Then
             strSQL = "Delete From MTDriver Where DriverNo= '" & G_objService.SB_FormatSQLString(strKey) & "'"
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                lObjStatus = SysConst.SysObjStatusConstants.sodsNew
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
                 bCheck = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -780,7 +780,7 @@ L0:
     ''' </summary>
     Public Sub ClearData(Optional bCopy As Boolean = False)
 
-        lObjStatus = SysConst.SysObjStatusConstants.sodsNew
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
 
         strDriverNo = ""
         strDriverNameC = ""
@@ -824,11 +824,11 @@ L0:
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case SysConst.SysObjStatusConstants.sodsNew
-            Case SysConst.SysObjStatusConstants.sodsChange
-            Case SysConst.SysObjStatusConstants.sodsLoaded
-                lObjStatus = SysConst.SysObjStatusConstants.sodsChange
-            Case SysConst.SysObjStatusConstants.sodsNotLoad
+            Case SysConst.SysObjStatusConstants.SysObjStatusNew
+            Case SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 

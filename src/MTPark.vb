@@ -3,8 +3,8 @@ Imports AWSysBase.SysConst
 Imports AWSysBase.SysBase
 
 ''' <summary>
-''' Holds one MTPark row in memory. ObjStatus decides what SaveToDB does: ADD inserts, MODIFY
-''' updates, READ writes nothing. All database access goes through G_objService, set with
+''' Holds one MTPark row in memory. ObjStatus decides what SaveToDB does: New inserts, Changed
+''' updates, Loaded writes nothing. All database access goes through G_objService, set with
 ''' SetService.
 ''' </summary>
 Public Class MTPark
@@ -78,7 +78,7 @@ Public Class MTPark
     '初始化
     '----------------------------------------------------------------------
     Sub New()
-        ' A new object starts empty in ADD status, ready to be filled and inserted.
+        ' A new object starts empty in New status, ready to be filled and inserted.
         SetDefaultNew() '将扩展属性设为缺省值
     End Sub
 
@@ -139,8 +139,8 @@ Public Class MTPark
             ParkNameC = strParkNameC
         End Get
         Set(value As String)
-            ' Each setter compares before storing. Assigning an equal value leaves a READ record
-            ' READ, and SaveToDB then writes nothing.
+            ' Each setter compares before storing. Assigning an equal value leaves a Loaded record
+            ' Loaded, and SaveToDB then writes nothing.
             If strParkNameC <> value Then
                 strParkNameC = value
                 ChangeObjStatus()
@@ -558,7 +558,7 @@ Public Class MTPark
         End If
         If strKey = "" Then
             ' An empty key returns before the error handler, so the current data is kept. Any
-            ' later failure goes to L1, which clears every field and resets status to ADD.
+            ' later failure goes to L1, which clears every field and resets status to New.
             Return False
         End If
         LoadFromDB = False
@@ -577,9 +577,9 @@ Public Class MTPark
             strErrorMsg = "没有数据库联结!"
             GoTo L1
         End If
-        ' READ is set only after a successful load, so later setter calls move the object to
-        ' MODIFY.
-        lObjStatus = SysObjStatusConstants.SA_STATUS_READ
+        ' Loaded is set only after a successful load, so later setter calls move the object to
+        ' Changed.
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
         Exit Function
 
 L1:
@@ -596,7 +596,7 @@ L1:
     '----------------------------------------------------------------------
     Function CopyFromDB(Optional strKey As String = "") As Boolean
         ' Turns a stored record into the template for a new one. Values are loaded and status
-        ' becomes ADD, so SaveToDB inserts. ParkNo still holds the source key, so saving without
+        ' becomes New, so SaveToDB inserts. ParkNo still holds the source key, so saving without
         ' changing it or emptying it fails the existence check.
         If strKey = "" Then
             strKey = strParkNo
@@ -604,14 +604,14 @@ L1:
 
         If strKey = "" Then CopyFromDB = False : Exit Function
         ' Shortcut when this key is already loaded and unedited: no reread, only the switch to
-        ' ADD. A MODIFY object rereads instead, which discards its unsaved edits.
-        If strKey = strParkNo And lObjStatus = SysObjStatusConstants.SA_STATUS_READ Then
-            lObjStatus = SysObjStatusConstants.SA_STATUS_ADD
+        ' New. A Changed object rereads instead, which discards its unsaved edits.
+        If strKey = strParkNo And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded Then
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
             Exit Function
         End If
         If LoadFromDB(strKey) Then
-            lObjStatus = SysObjStatusConstants.SA_STATUS_ADD
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         Else
             CopyFromDB = False
@@ -629,7 +629,7 @@ L1:
         ' Each status branch needs the connection, so the check comes before the status is read.
         If G_objService.DB_IsConnect() = True Then
             Select Case lObjStatus
-                Case SysObjStatusConstants.SA_STATUS_ADD '新增状态
+                Case SysObjStatusConstants.SysObjStatusNew '新增状态
                     ' An empty key is filled from the system numbering for the car park
                     ' maintenance type. A caller can empty ParkNo before saving to get a new
                     ' number instead of a duplicate.
@@ -642,7 +642,7 @@ L1:
 
                     End If
                     ' This runs after a key is generated, so a generated number is checked too. On
-                    ' a duplicate the status stays ADD and ParkNo keeps the tried value. The
+                    ' a duplicate the status stays New and ParkNo keeps the tried value. The
                     ' message is set without the error-handler suffix.
                     If CheckKeyExist(strParkNo) = True Then
                         bFlg = False
@@ -656,27 +656,27 @@ L1:
                     End If
                     strSQL = GetInsertSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
-                        ' Back to READ after the insert. Saving again without edits does nothing
+                        ' Back to Loaded after the insert. Saving again without edits does nothing
                         ' and returns True.
-                        lObjStatus = SysObjStatusConstants.SA_STATUS_READ
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
-                Case SysObjStatusConstants.SA_STATUS_MODIFY '更新状态
+                Case SysObjStatusConstants.SysObjStatusChanged '更新状态
                     strSQL = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
-                        lObjStatus = SysObjStatusConstants.SA_STATUS_READ
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
                 ' Nothing is changed, so nothing is written. The call still reports success.
-                Case SysObjStatusConstants.SA_STATUS_READ '读取
+                Case SysObjStatusConstants.SysObjStatusLoaded '读取
                     SaveToDB = True
-                ' Del or any other status is refused, and no SQL is sent.
+                ' Deleted or any other status is refused, and no SQL is sent.
                 Case Else
                     strErrorMsg = "当前对象状态错误!"
                     GoTo L2
@@ -697,7 +697,7 @@ L2:
     '----------------------------------------------------------------------
     Function Delete(Optional strKey As String = "") As Boolean
         ' Deletes the row by key whatever the object status is. On success the object is cleared
-        ' and left in ADD, even when strKey named a different record than the one loaded. On
+        ' and left in New, even when strKey named a different record than the one loaded. On
         ' failure the in-memory data is kept.
         Dim bReturn As Boolean
         Dim strSQL As String
@@ -720,9 +720,9 @@ L2:
         '判断是否与数据库连接
         If G_objService.DB_IsConnect() = True Then
             strSQL = strSQL & "Delete From MTPark Where ParkNo= '" & G_objService.SB_FormatSQLString(strKey) & "'"
-            ' The status becomes ADD at once. ClearData below resets it the same way.
+            ' The status becomes New at once. ClearData below resets it the same way.
             If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
-                lObjStatus = SysObjStatusConstants.SA_STATUS_ADD
+                lObjStatus = SysObjStatusConstants.SysObjStatusNew
                 bReturn = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -940,9 +940,9 @@ L0:
     ' 函数说明: 清除数据
     '----------------------------------------------------------------------
     Public Sub ClearData()
-        ' Clearing also resets the status to ADD, so a cleared object saves as a new record. The
+        ' Clearing also resets the status to New, so a cleared object saves as a new record. The
         ' constructor and a failed load rely on this.
-        lObjStatus = SysObjStatusConstants.SA_STATUS_ADD
+        lObjStatus = SysObjStatusConstants.SysObjStatusNew
         strParkNo = ""
         strParkNameC = ""
         strParkNameE = ""
@@ -992,14 +992,14 @@ L0:
     '----------------------------------------------------------------------
     Private Sub ChangeObjStatus()
 
-        ' Only READ becomes MODIFY. A record in ADD stays ADD when edited, so it is still
-        ' inserted, not updated. MODIFY and Del are left as they are.
+        ' Only Loaded becomes Changed. A record in New stays New when edited, so it is still
+        ' inserted, not updated. Changed and Deleted are left as they are.
         Select Case lObjStatus
-            Case SysObjStatusConstants.SA_STATUS_ADD
-            Case SysObjStatusConstants.SA_STATUS_READ
-                lObjStatus = SysObjStatusConstants.SA_STATUS_MODIFY
-            Case SysObjStatusConstants.SA_STATUS_MODIFY
-            Case SysObjStatusConstants.SA_STATUS_Del
+            Case SysObjStatusConstants.SysObjStatusNew
+            Case SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 

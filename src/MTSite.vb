@@ -7,8 +7,8 @@ Public Class MTSite
     Inherits AWSysBase.SysBaseCargo
 
     ''' <summary>
-    ''' Holds one MTSite row. lObjStatus decides what SaveToDB does: SO_NEW inserts, SO_CHANGED
-    ''' updates, SO_SAVED writes nothing.
+    ''' Holds one MTSite row. lObjStatus decides what SaveToDB does: New inserts, Changed
+    ''' updates, Loaded writes nothing.
     ''' </summary>
     Private lObjStatus As SysObjStatusConstants '对象状态
     Private strErrorMsg As String '错误信息
@@ -60,7 +60,7 @@ Public Class MTSite
             ObjStatus = lObjStatus
         End Get
         Set(ByVal Value As SysObjStatusConstants)
-            ' The status setter takes any value with no check. Setting SO_SAVED on unsaved data
+            ' The status setter takes any value with no check. Setting Loaded on unsaved data
             ' makes SaveToDB skip the write.
             If lObjStatus = Value Then Exit Property
             lObjStatus = Value
@@ -347,7 +347,7 @@ Public Class MTSite
     Public Function LoadFromDB(Optional ByVal strKey As String = "") As Boolean
 
         ' Loading writes the fields directly, bypassing the setters, so it does not mark the
-        ' object changed, and it ends in SO_SAVED.
+        ' object changed, and it ends in Loaded.
         On Error GoTo L1
         If strKey = "" Then strKey = strSiteNo
 
@@ -370,7 +370,7 @@ Public Class MTSite
         End If
 
         '更改对象状态为对象存在
-        lObjStatus = SysObjStatusConstants.SO_SAVED
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
 
         Exit Function
 
@@ -391,17 +391,17 @@ L1:
         If strKey = "" Then
             CopyFromDB = False
 
-        ElseIf strKey = strSiteNo And lObjStatus = SysObjStatusConstants.SO_SAVED Then
+        ElseIf strKey = strSiteNo And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded Then
             ' Same key and already saved means the fields in memory already match the row, so
-            ' there is no reload. Turning the status to SO_NEW makes the next SaveToDB an INSERT,
+            ' there is no reload. Turning the status to New makes the next SaveToDB an INSERT,
             ' which CheckKeyExist refuses unless SiteNo is given a new value first.
-            lObjStatus = SysObjStatusConstants.SO_NEW
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
 
         ElseIf LoadFromDB(strKey) = True Then
             ' Every other case reloads from the database, including unsaved edits on the same key,
             ' so those edits are lost.
-            lObjStatus = SysObjStatusConstants.SO_NEW
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         Else
             CopyFromDB = False
@@ -420,7 +420,7 @@ L1:
 
             '根据不同情况处理
             Select Case lObjStatus
-                Case SysObjStatusConstants.SO_NEW
+                Case SysObjStatusConstants.SysObjStatusNew
                     ' On a NEW object the key must not exist yet. This check is what stops a copy
                     ' made by CopyFromDB from being saved under its old key.
                     If CheckKeyExist(strSiteNo) = True Then SaveToDB = False : strErrorMsg = "保存失败: 当前编号的记录已经存在!" : Exit Function
@@ -432,30 +432,30 @@ L1:
                     strSQL = GetInsertSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
                         '更改对象状态为对象存在
-                        lObjStatus = SysObjStatusConstants.SO_SAVED
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
 
-                Case SysObjStatusConstants.SO_CHANGED
+                Case SysObjStatusConstants.SysObjStatusChanged
                     strSQL = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
                         '更改对象状态为对象存在
-                        lObjStatus = SysObjStatusConstants.SO_SAVED
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
 
-                Case SysObjStatusConstants.SO_SAVED
+                Case SysObjStatusConstants.SysObjStatusLoaded
                     ' Nothing is unsaved, so this reports success without touching the database.
                     SaveToDB = True
 
                 Case Else
-                    ' SO_EMPTY ends here, because ChangeObjStatus never moves an object out of it.
+                    ' Deleted ends here, because ChangeObjStatus never moves an object out of it.
                     strErrorMsg = "当前对象状态错误!"
                     GoTo L2
             End Select
@@ -490,7 +490,7 @@ L2:
         If LoadFromDB(strKey) = False Then Exit Function
 
         ' The sites named by system values 26000 and 26001 are refused. The object then still
-        ' holds the loaded record, in SO_SAVED.
+        ' holds the loaded record, in Loaded.
         If strSiteNo = G_objService.DB_GetSystemValue(26000) Or strSiteNo = G_objService.DB_GetSystemValue(26001) Then
             strErrorMsg = "系统内置站点，不可删除!"
             Return False
@@ -501,7 +501,7 @@ L2:
             strSQL = strSQL & "Delete From MTSite Where SiteNo= '" & G_objService.SB_FormatSQLString(strKey) & "'"
             If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
                 '更改对象状态为对象不存在
-                lObjStatus = SysObjStatusConstants.SO_NEW
+                lObjStatus = SysObjStatusConstants.SysObjStatusNew
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -675,8 +675,8 @@ L0:
 
     '清除所有对象数据，对象置为缺省状态
     Public Sub ClearData()
-        ' Resets every field and sets the status to SO_NEW. strErrorMsg is left as it is.
-        lObjStatus = SysObjStatusConstants.SO_NEW
+        ' Resets every field and sets the status to New. strErrorMsg is left as it is.
+        lObjStatus = SysObjStatusConstants.SysObjStatusNew
         strSiteNo = ""
         strSiteNameC = ""
         strRemberCode = ""
@@ -710,21 +710,21 @@ L0:
 
     End Sub
 
-    '设当前为修改态，如果已经不是新增态或空态，则设成“修改态” SO_CHANGED
+    '设当前为修改态，如果已经不是新增态或空态，则设成“修改态” Changed
     Private Sub ChangeObjStatus()
         ' Only SAVED becomes CHANGED. NEW stays NEW so the save is still an INSERT, and EMPTY
         ' stays EMPTY, which SaveToDB rejects.
         Select Case lObjStatus
-            Case SysObjStatusConstants.SO_NEW '新增态
+            Case SysObjStatusConstants.SysObjStatusNew '新增态
                 '不变
 
-            Case SysObjStatusConstants.SO_CHANGED '已经修改过的状态
+            Case SysObjStatusConstants.SysObjStatusChanged '已经修改过的状态
                 '不变
 
-            Case SysObjStatusConstants.SO_SAVED '对象已经保存态
-                lObjStatus = SysObjStatusConstants.SO_CHANGED '改变为修改态
+            Case SysObjStatusConstants.SysObjStatusLoaded '对象已经保存态
+                lObjStatus = SysObjStatusConstants.SysObjStatusChanged '改变为修改态
 
-            Case SysObjStatusConstants.SO_EMPTY '空态
+            Case SysObjStatusConstants.SysObjStatusDeleted '空态
 
         End Select
     End Sub

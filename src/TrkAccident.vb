@@ -14,8 +14,8 @@ Public Class TrkAccident
 
 
     ''' <summary>
-    ''' Drives SaveToDB. PjObjStatusInsertMode inserts, PjObjStatusModefyied updates, and
-    ''' PjObjStatusLoadFromDB saves nothing but still reports success. Any other value makes
+    ''' Drives SaveToDB. New inserts, Changed updates, and
+    ''' Loaded saves nothing but still reports success. Any other value makes
     ''' SaveToDB fail.
     ''' </summary>
     Private lObjStatus As AWSysBase.SysConst.SysObjStatusConstants
@@ -834,7 +834,7 @@ Public Class TrkAccident
 
         ' The state is set only after every field has loaded. LoadDataFromDB writes the private
         ' members directly, so the load itself never flips the state to modified.
-        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusLoadFromDB
+        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
         Exit Function
 
 error_handle:
@@ -862,12 +862,12 @@ error_handle:
 
             CopyFromDB = False
 
-        ElseIf lKey = lTrkAccidentID And lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusLoadFromDB Then
+        ElseIf lKey = lTrkAccidentID And lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded Then
 
             ' The same row is already loaded with no pending edits, so the fields already match
             ' the database and are not read again. The key is cleared as after a reload.
             lTrkAccidentID = -1
-            lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusInsertMode
+            lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         Else
 
@@ -876,7 +876,7 @@ error_handle:
             ' row. If the load fails, LoadFromDB has already cleared the object.
             If LoadFromDB(lKey) = True Then
                 lTrkAccidentID = -1
-                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusInsertMode
+                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
                 CopyFromDB = True
             Else
                 CopyFromDB = False
@@ -900,7 +900,7 @@ error_handle:
 
             Select Case lObjStatus
 
-                Case AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusInsertMode
+                Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
 
                     tmpSQL = GetInsertSQL()
 
@@ -912,7 +912,7 @@ error_handle:
                     ' Only a positive key counts as success. Zero or a negative result leaves the
                     ' object in insert mode and returns False.
                     If lTrkAccidentID > 0 Then
-                        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusLoadFromDB
+                        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "新增数据错误!"
@@ -920,14 +920,14 @@ error_handle:
                     End If
 
 
-                Case AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusModefyied
+                Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusChanged
 
                     tmpSQL = GetUpdateSQL()
 
                     ' The update is sent only when a setter has flagged a change since the last
                     ' load or save. After it succeeds, the object is back in the loaded state.
                     If G_objService.DB_ExecUpdateSQL(tmpSQL, False) = True Then
-                        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusLoadFromDB
+                        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
@@ -936,9 +936,9 @@ error_handle:
 
                 ' An unchanged loaded object needs no statement, so it reports success without
                 ' going to the database.
-                Case AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusLoadFromDB
+                Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
-                ' Reached for PjObjStatusDeleteConfirm or any other state forced through
+                ' Reached for Deleted or any other state forced through
                 ' ObjStatus.
                 Case Else
                     strErrorMsg = "当前对象状态错误!"
@@ -988,7 +988,7 @@ error_handle:
             If G_objService.DB_ExecUpdateSQL(tmpSQL, False) = True Then
                 ' After a successful delete the object is cleared below. It becomes a blank
                 ' insert-mode record with key -1.
-                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusInsertMode
+                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -1319,7 +1319,7 @@ error_handle:
         ' This must stay first. The AcdFlowCode through AcdCmpSource lines below go through the
         ' property setters, and ChangeObjStatus leaves InsertMode alone. Moving this line later
         ' could leave a loaded object marked modified with blank fields.
-        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusInsertMode
+        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
         lTrkAccidentID = -1
         ' Linked IDs reset to -1, not 0. A cleared record saved as is writes -1 into these
         ' columns.
@@ -1415,18 +1415,18 @@ error_handle:
 
             ' A new or copied record stays in insert mode after edits, so the next save still
             ' inserts.
-            Case AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusInsertMode
+            Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
 
             ' An object already marked modified stays that way until SaveToDB or a load resets it.
-            Case AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusModefyied
+            Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusChanged
 
             ' The first edit after a load or a successful save makes the next SaveToDB send an
             ' UPDATE.
-            Case AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusLoadFromDB
-                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusModefyied
+            Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusChanged
             ' Edits while a delete is pending do not change the state, and SaveToDB refuses to
             ' save in this state.
-            Case AWSysBase.SysConst.SysObjStatusConstants.PjObjStatusDeleteConfirm
+            Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusDeleted
 
         End Select
 

@@ -10,8 +10,8 @@ Inherits AWSysBase.SysBaseCargo
 
 #Region "对象内部变量声明"
     ''' <summary>
-    ''' objNew means the values are to be saved as a new row. objChanged means a loaded row has been
-    ''' edited since the load or the last save. objNormal means the values match the stored row as
+    ''' New means the values are to be saved as a new row. Changed means a loaded row has been
+    ''' edited since the load or the last save. Loaded means the values match the stored row as
     ''' far as this object has seen.
     ''' </summary>
     Private lObjStatus As SysObjStatusConstants
@@ -114,7 +114,7 @@ Inherits AWSysBase.SysBaseCargo
 #End Region
 
     ''' <summary>
-    ''' A new object starts from ClearData, with ID -1 and status objNew, so its first SaveToDB
+    ''' A new object starts from ClearData, with ID -1 and status New, so its first SaveToDB
     ''' inserts.
     ''' </summary>
     Public Sub New()
@@ -137,8 +137,8 @@ Inherits AWSysBase.SysBaseCargo
     End Function
 
     ''' <summary>
-    ''' The setter accepts any value without checks. Forcing objNew on a loaded object makes the
-    ''' next save insert a copy, and forcing objChanged makes it write every column.
+    ''' The setter accepts any value without checks. Forcing New on a loaded object makes the
+    ''' next save insert a copy, and forcing Changed makes it write every column.
     ''' </summary>
     Public Property ObjStatus As AWSysBase.SysConst.SysObjStatusConstants
         Get
@@ -184,7 +184,7 @@ Inherits AWSysBase.SysBaseCargo
         End Get
         Set(ByVal NewValue As Integer)
             ' Each setter marks the object changed only when the value really differs. Assigning
-            ' the same value again keeps a loaded object objNormal, and SaveToDB then skips the
+            ' the same value again keeps a loaded object Loaded, and SaveToDB then skips the
             ' update.
             If lOrderBillID <> NewValue Then
                 lOrderBillID = NewValue
@@ -1271,7 +1271,7 @@ Inherits AWSysBase.SysBaseCargo
 #Region "存取数据库方法，包括:LoadFromDB,SaveToDB和内部数据库操作函数"
     ''' <summary>
     ''' Reads one TrkCarBill row into this object. With no key the current ID is used. On success
-    ''' the object holds the row and is objNormal; on any failure it is cleared to a blank new
+    ''' the object holds the row and is Loaded; on any failure it is cleared to a blank new
     ''' record.
     ''' </summary>
     Public Function LoadFromDB(Optional ByVal lKey As Integer = -1) As Boolean
@@ -1295,12 +1295,12 @@ Inherits AWSysBase.SysBaseCargo
         End If
 
         ' The fields were written to the private variables directly, bypassing the setters, so the
-        ' status is set here. objNormal means a SaveToDB without further edits does nothing.
-        lObjStatus = SysObjStatusConstants.objNormal
+        ' status is set here. Loaded means a SaveToDB without further edits does nothing.
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
         Exit Function
 L1:
         ' Every failure, including a key with no row, wipes all fields, resets the ID to -1 and
-        ' sets the status to objNew. A failed load therefore leaves a blank new record, and a
+        ' sets the status to New. A failed load therefore leaves a blank new record, and a
         ' SaveToDB after it would insert that blank record rather than update anything.
         ClearData()
         ' ErrorToString() gives the text of the last runtime error, or an empty string when none
@@ -1320,16 +1320,16 @@ L1:
 
         If lKey < 0 Then
             CopyFromDB = False
-        ElseIf lKey = lTrkCarBillID And lObjStatus = SysObjStatusConstants.objNormal Then
+        ElseIf lKey = lTrkCarBillID And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded Then
             lTrkCarBillID = -1
-            lObjStatus = SysObjStatusConstants.objNew
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         ElseIf LoadFromDB(lKey) Then
             'set key to -1 & NEW ID
             lTrkCarBillID = -1
-            ' With the ID at -1 and the status objNew, the loaded values act as a template.
+            ' With the ID at -1 and the status New, the loaded values act as a template.
             ' SaveToDB inserts them as a second row and does not touch the source row.
-            lObjStatus = SysObjStatusConstants.objNew
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         Else
             CopyFromDB = False
@@ -1338,7 +1338,7 @@ L1:
 
     ''' <summary>
     ''' Writes this object to TrkCarBill according to its status. It returns True only when the
-    ''' database step succeeded or none was needed, and it leaves the status objNormal on success.
+    ''' database step succeeded or none was needed, and it leaves the status Loaded on success.
     ''' </summary>
     Public Function SaveToDB() As Boolean
         Dim strSQL As String
@@ -1347,38 +1347,38 @@ L1:
 
         SaveToDB = False
         If G_objService.DB_IsConnect Then
-            ' The status decides the statement. objNew inserts, objChanged updates by ID,
-            ' objNormal returns True without touching the database, and any other value, such as
-            ' objNull, is rejected. Setting ObjStatus to objChanged first forces a full update of
+            ' The status decides the statement. New inserts, Changed updates by ID,
+            ' Loaded returns True without touching the database, and any other value, such as
+            ' Deleted, is rejected. Setting ObjStatus to Changed first forces a full update of
             ' an unedited object.
             Select Case lObjStatus
-                Case SysObjStatusConstants.objNew
+                Case SysObjStatusConstants.SysObjStatusNew
                     strSQL = GetInsertSQL()
                     ' The ID returned by DB_GetInsertID is stored before it is checked. After a
                     ' failed insert, lTrkCarBillID therefore holds that returned value (zero or
-                    ' less) rather than -1. The status stays objNew, so the next SaveToDB tries
+                    ' less) rather than -1. The status stays New, so the next SaveToDB tries
                     ' the insert again. Only a positive ID counts as success.
                     lTrkCarBillID = G_objService.DB_GetInsertID(strSQL, False)
                     If lTrkCarBillID > 0 Then
-                        lObjStatus = SysObjStatusConstants.objNormal
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
-                Case SysObjStatusConstants.objChanged
+                Case SysObjStatusConstants.SysObjStatusChanged
                     strSQL = GetUpdateSQL()
                     ' Success is whatever DB_ExecUpdateSQL reports. On False the status stays
-                    ' objChanged, so a later SaveToDB tries the update again.
+                    ' Changed, so a later SaveToDB tries the update again.
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                        lObjStatus = SysObjStatusConstants.objNormal
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
 
-                Case SysObjStatusConstants.objNormal
+                Case SysObjStatusConstants.SysObjStatusLoaded
                     'do nothing except return true
                     SaveToDB = True
                 Case Else
@@ -1421,7 +1421,7 @@ L2:
             ' statement.
             strSQL = "Delete From TrkCarBill Where TrkCarBillID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                lObjStatus = SysObjStatusConstants.objNew
+                lObjStatus = SysObjStatusConstants.SysObjStatusNew
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -1435,7 +1435,7 @@ L2:
         End If
 
         ' This runs after every successful delete, even when lKey named a different row from the
-        ' one held in this object. The object always ends blank, with ID -1 and status objNew.
+        ' one held in this object. The object always ends blank, with ID -1 and status New.
         ClearData()
         Exit Function
 L1:
@@ -1879,11 +1879,11 @@ L0:
 
 #Region "內部函数及处理事件"
     ''' <summary>
-    ''' Resets every field to its empty value and the object to objNew with ID -1, so whatever is
+    ''' Resets every field to its empty value and the object to New with ID -1, so whatever is
     ''' saved after a clear is treated as a new record. strErrorMsg is not touched.
     ''' </summary>
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-        lObjStatus = SysObjStatusConstants.objNew
+        lObjStatus = SysObjStatusConstants.SysObjStatusNew
 
         lTrkCarBillID = -1
         ' The empty OrderBillID is -1, while the other integer fields reset to 0. Both are saved
@@ -1988,19 +1988,19 @@ L0:
 
 
     ''' <summary>
-    ''' Only objNormal moves to objChanged. A new object stays objNew, so edits made before the
-    ''' first save still end in an insert. objNull is left as it is, and SaveToDB refuses that
+    ''' Only Loaded moves to Changed. A new object stays New, so edits made before the
+    ''' first save still end in an insert. Deleted is left as it is, and SaveToDB refuses that
     ''' state.
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case SysObjStatusConstants.objNew
+            Case SysObjStatusConstants.SysObjStatusNew
                 'status = new do nothing
-            Case SysObjStatusConstants.objChanged
+            Case SysObjStatusConstants.SysObjStatusChanged
                 'do nothing is already changed
-            Case SysObjStatusConstants.objNormal
-                lObjStatus = SysObjStatusConstants.objChanged
-            Case SysObjStatusConstants.objNull
+            Case SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusDeleted
                 'do nothing
         End Select
     End Sub

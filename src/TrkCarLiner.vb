@@ -36,7 +36,7 @@ Public Class TrkCarLiner
     '//   声明TrkCarLiner表（车运单分像）的属性存取函数
     '/////////////////////////////////////////////////
     Public Sub New()
-        ' A new object starts cleared, as sysNewObj with ID -1, so its first SaveToDB inserts.
+        ' A new object starts cleared, as New with ID -1, so its first SaveToDB inserts.
         Call SetDefaultNew()
     End Sub
     Public Function SetService(ByVal objSvc As AWSysBase.SysServer) As Boolean
@@ -57,7 +57,7 @@ Public Class TrkCarLiner
             ObjStatus = lObjStatus
         End Get
         Set(ByVal value As AWSysBase.SysConst.SysObjStatusConstants)
-            ' The status is taken as given. Setting sysInDBList by hand makes SaveToDB skip the
+            ' The status is taken as given. Setting Loaded by hand makes SaveToDB skip the
             ' write.
             If lObjStatus <> value Then
                 lObjStatus = value
@@ -91,7 +91,7 @@ Public Class TrkCarLiner
         End Get
         Set(ByVal value As Integer)
             ' Every data setter marks the record dirty only when the value actually differs, so
-            ' assigning the same value keeps sysInDBList.
+            ' assigning the same value keeps Loaded.
             If lTrkCarBillID <> value Then
                 lTrkCarBillID = value
                 Call ChangeObjStatus()
@@ -297,11 +297,11 @@ Public Class TrkCarLiner
             strErrorMsg = "没有数据库联结!"
             GoTo L1
         End If
-        lObjStatus = SysObjStatusConstants.sysInDBList '对象状态_在数据库中
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded '对象状态_在数据库中
         LoadFromDB = bLoad
         Exit Function
 L1:
-        ' Any failure wipes every field and resets the object to sysNewObj with ID -1.
+        ' Any failure wipes every field and resets the object to New with ID -1.
         Call ClearData()
         ' Error text is appended, not replaced, so messages build up over calls until ErrorMessage
         ' is reset.
@@ -312,16 +312,16 @@ L1:
         If lKey < 0 Then lKey = lTrkCarLinerID
         If lKey < 0 Then
             CopyFromDB = False
-        ElseIf lKey = lTrkCarLinerID And lObjStatus = SysObjStatusConstants.sysInDBList Then
+        ElseIf lKey = lTrkCarLinerID And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded Then
             lTrkCarLinerID = -1
-            lObjStatus = SysObjStatusConstants.sysNewObj '对象状态_新对象
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew '对象状态_新对象
             CopyFromDB = True
         Else
             If LoadFromDB(lKey) Then
                 ' Setting the ID to -1 marks the copy as not yet stored. GetInsertSQL never lists
                 ' the ID, so the next save creates a new row.
                 lTrkCarLinerID = -1
-                lObjStatus = SysObjStatusConstants.sysNewObj '对象状态_新对象
+                lObjStatus = SysObjStatusConstants.SysObjStatusNew '对象状态_新对象
                 CopyFromDB = True
             Else
                 CopyFromDB = False
@@ -333,33 +333,33 @@ L1:
         Dim STmpSQLstr As String
         If G_objService.DB_IsConnect Then
             Select Case lObjStatus
-                Case SysObjStatusConstants.sysNewObj '对象状态_新对象
+                Case SysObjStatusConstants.SysObjStatusNew '对象状态_新对象
                     '生成插入语句
                     STmpSQLstr = GetInsertSQL()
                     ' The returned ID is stored even when it is 0 or negative. The status then
-                    ' stays sysNewObj, so a repeated save inserts again.
+                    ' stays New, so a repeated save inserts again.
                     lTrkCarLinerID = G_objService.DB_GetInsertID(STmpSQLstr, False)
                     If lTrkCarLinerID > 0 Then
-                        lObjStatus = SysObjStatusConstants.sysInDBList ' 对象状态_在数据库中
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded ' 对象状态_在数据库中
                         SaveToDB = True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
-                Case SysObjStatusConstants.sysUpdate
+                Case SysObjStatusConstants.SysObjStatusChanged
                     '生成更新语句
                     STmpSQLstr = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(STmpSQLstr, False) Then
-                        lObjStatus = SysObjStatusConstants.sysInDBList ' 对象状态_在数据库中
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded ' 对象状态_在数据库中
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
                 ' An unchanged record reports success without touching the database.
-                Case SysObjStatusConstants.sysInDBList
+                Case SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
-                ' This also catches sysDelete. A failed save leaves the fields and the status as
+                ' This also catches Deleted. A failed save leaves the fields and the status as
                 ' they were, unlike a failed load.
                 Case Else
                     strErrorMsg = "当前对象状态错误!"
@@ -388,7 +388,7 @@ L2:
             strSQL = "Delete From TrkCarLiner Where TrkCarLinerID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
                 ' On success the object is marked new. The ClearData below also resets its fields.
-                lObjStatus = SysObjStatusConstants.sysNewObj '对象状态_新对象
+                lObjStatus = SysObjStatusConstants.SysObjStatusNew '对象状态_新对象
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -418,7 +418,7 @@ L1:
         ' clears them.
         LoadDataFromDB = True
         ' The fields are assigned directly rather than through the properties, so loading does not
-        ' trigger ChangeObjStatus. LoadFromDB sets sysInDBList afterwards.
+        ' trigger ChangeObjStatus. LoadFromDB sets Loaded afterwards.
         lTrkCarLinerID = G_objService.SB_MyVal(rdsTmp.Fields("TrkCarLinerID").Value)
         lTrkCarBillID = G_objService.SB_MyVal(rdsTmp.Fields("TrkCarBillID").Value)
         strLinerSiteNo = G_objService.SB_MyTrim(rdsTmp.Fields("LinerSiteNo").Value)
@@ -518,7 +518,7 @@ L0:
 
     '清空对象数据
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-        lObjStatus = SysObjStatusConstants.sysNewObj '对象状态_新对象
+        lObjStatus = SysObjStatusConstants.SysObjStatusNew '对象状态_新对象
         '/////////////////////////////////////////////////
         '//   声明TrkCarLiner表（车运单分像）的相关变量
         '/////////////////////////////////////////////////
@@ -548,18 +548,18 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Only a record that matches its database row (sysInDBList) becomes sysUpdate when a field
-    ''' changes. A new object stays sysNewObj, so SaveToDB still inserts it, and sysDelete is left
+    ''' Only a record that matches its database row (Loaded) becomes Changed when a field
+    ''' changes. A new object stays New, so SaveToDB still inserts it, and Deleted is left
     ''' unchanged.
     ''' </summary>
     Private Sub ChangeObjStatus()
         '改变对象状态
         Select Case lObjStatus
-            Case SysObjStatusConstants.sysNewObj '对象状态_新对象
-            Case SysObjStatusConstants.sysUpdate '对象状态_更新
-            Case SysObjStatusConstants.sysInDBList '对象状态_在数据库中
-                lObjStatus = SysObjStatusConstants.sysUpdate '对象状态_更新
-            Case SysObjStatusConstants.sysDelete '对象状态_删除
+            Case SysObjStatusConstants.SysObjStatusNew '对象状态_新对象
+            Case SysObjStatusConstants.SysObjStatusChanged '对象状态_更新
+            Case SysObjStatusConstants.SysObjStatusLoaded '对象状态_在数据库中
+                lObjStatus = SysObjStatusConstants.SysObjStatusChanged '对象状态_更新
+            Case SysObjStatusConstants.SysObjStatusDeleted '对象状态_删除
         End Select
     End Sub
 End Class

@@ -2,8 +2,8 @@ Option Strict Off
 Option Explicit On
 
 ''' <summary>
-''' Holds one TrkCarVerify row and tracks its state through lObjStatus (NEW, EDITED, SAVED,
-''' DELETED). SaveToDB picks insert or update from that state.
+''' Holds one TrkCarVerify row and tracks its state through lObjStatus (New, Changed, Loaded,
+''' Deleted). SaveToDB picks insert or update from that state.
 ''' </summary>
 Public Class TrkCarVerify
     Inherits AWSysBase.SysBaseCargo
@@ -36,7 +36,7 @@ Public Class TrkCarVerify
 
     Public Sub New()
         MyBase.New()
-        ' A new object starts as an empty NEW record with ID -1.
+        ' A new object starts as an empty New record with ID -1.
         SetDefaultNew()
     End Sub
 	
@@ -94,7 +94,7 @@ Public Class TrkCarVerify
 		End Get
 		Set(ByVal Value As Integer)
 			' The value is compared first, so assigning the value already held does not turn a
-			' SAVED record into EDITED.
+			' Loaded record into Changed.
 			If lTrkCarBillID <> Value Then
 				lTrkCarBillID = Value
 				ChangeObjStatus()
@@ -371,12 +371,12 @@ Public Class TrkCarVerify
 			strErrorMsg = "没有数据库联结!"
 			GoTo LoadFromDB_Error
 		End If
-		' Only a successful load reaches this line, so later setter calls mark the record EDITED.
-		lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_SAVED
+		' Only a successful load reaches this line, so later setter calls mark the record Changed.
+		lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
 		Exit Function
 		
 LoadFromDB_Error: 
-		' On any failure, including a missing row, the object is reset to an empty NEW record.
+		' On any failure, including a missing row, the object is reset to an empty New record.
 		ClearData()
 		' The message is appended to, never reset, so text from earlier failures stays in front.
 		strErrorMsg = strErrorMsg & ErrorToString()
@@ -391,15 +391,15 @@ LoadFromDB_Error:
 		
 		If lKey < 0 Then
 			CopyFromDB = False
-		ElseIf lKey = lTrkCarVerifyID And lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_SAVED Then 
+		ElseIf lKey = lTrkCarVerifyID And lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded Then 
 			lTrkCarVerifyID = -1
-			lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_NEW
+			lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
 			CopyFromDB = True
 		ElseIf LoadFromDB(lKey) = True Then 
-			' With ID -1 and status NEW, a later SaveToDB inserts a new row and leaves the source
+			' With ID -1 and status New, a later SaveToDB inserts a new row and leaves the source
 			' row untouched.
 			lTrkCarVerifyID = -1
-			lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_NEW
+			lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
 			CopyFromDB = True
 		Else
 			CopyFromDB = False
@@ -414,25 +414,25 @@ LoadFromDB_Error:
 		
 		If G_objService.DB_IsConnect = True Then
 			Select Case lObjStatus
-				Case AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_NEW
+				Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
 					
 					strSQL = GetInsertSQL()
 					' The new ID comes back from the insert. On a result of 0 or less it stays in
-					' the field and the status stays NEW, so a retry inserts again.
+					' the field and the status stays New, so a retry inserts again.
 					lTrkCarVerifyID = G_objService.DB_GetInsertID(strSQL, False)
 					If lTrkCarVerifyID > 0 Then
-						lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_SAVED
+						lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
 						SaveToDB = True
 					Else
 						strErrorMsg = "新增数据错误!"
 						GoTo SaveToDB_Error
 					End If
 					
-				Case AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_EDITED
+				Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusChanged
 					
 					strSQL = GetUpdateSQL
 					If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
-						lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_SAVED
+						lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
 						SaveToDB = True
 					Else
 						strErrorMsg = "更新数据错误!"
@@ -441,10 +441,10 @@ LoadFromDB_Error:
 					
 				' Nothing has changed since the last load or save, so no SQL runs and the result
 				' is True.
-				Case AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_SAVED
+				Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
 					SaveToDB = True
 					
-				' This covers DELETED and any other status. Such an object cannot be saved until
+				' This covers Deleted and any other status. Such an object cannot be saved until
 				' ClearData or a load resets it.
 				Case Else
 					strErrorMsg = "当前对象状态错误!"
@@ -490,7 +490,7 @@ SaveToDB_Error:
 			strSQL = "Delete From TrkCarVerify Where TrkCarVerifyID= " & lKey
 			
 			If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-				lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_DELETED
+				lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusDeleted
 				Delete = True
 			Else
 				strErrorMsg = "删除数据错误!"
@@ -503,8 +503,8 @@ SaveToDB_Error:
 			GoTo Delete_Error
 		End If
 		
-		' ClearData sets the status back to NEW and the ID to -1, so after a successful Delete the
-		' object reads as a fresh empty record, never as DELETED. This also happens when lKey
+		' ClearData sets the status back to New and the ID to -1, so after a successful Delete the
+		' object reads as a fresh empty record, never as Deleted. This also happens when lKey
 		' named a row other than the one held here.
 		ClearData()
 		Exit Function
@@ -653,7 +653,7 @@ LoadDataFromDB_Error:
 	
 	Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
 		
-		lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_NEW
+		lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
 		
 		' -1 marks a record with no database row. LoadFromDB, CopyFromDB and Delete treat any
 		' negative key as absent.
@@ -687,16 +687,16 @@ LoadDataFromDB_Error:
 	End Sub
 	
 	''' <summary>
-	''' Only a SAVED record becomes EDITED. A NEW record stays NEW, so a record that was never saved
-	''' is still inserted rather than updated, and a DELETED one is not revived by setter calls.
+	''' Only a Loaded record becomes Changed. A New record stays New, so a record that was never saved
+	''' is still inserted rather than updated, and a Deleted one is not revived by setter calls.
 	''' </summary>
 	Private Sub ChangeObjStatus()
 		Select Case lObjStatus
-			Case AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_NEW
-			Case AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_EDITED
-			Case AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_SAVED
-				lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_EDITED
-			Case AWSysBase.SysConst.SysObjStatusConstants.SysOBJ_DELETED
+			Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
+			Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusChanged
+			Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
+				lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusChanged
+			Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusDeleted
 		End Select
 	End Sub
 End Class

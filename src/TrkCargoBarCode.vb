@@ -3,8 +3,8 @@ Imports AWSysBase.SysConst
 Imports AWSysBase.SysServer
 
 ''' <summary>
-''' Holds one row of TrkCargoBarCode. ObjStatus decides what SaveToDB does: New inserts, Modified
-''' updates, Unchanged skips the database, and any other state is an error.
+''' Holds one row of TrkCargoBarCode. ObjStatus decides what SaveToDB does: New inserts, Changed
+''' updates, Loaded skips the database, and any other state is an error.
 ''' </summary>
 Public Class TrkCargoBarCode
     Inherits SysBaseCargo
@@ -55,7 +55,7 @@ Public Function SetService(ByVal objSvc As SysServer) As Boolean
     End Property
     ''' <summary>
     ''' This setter does not call ChangeObjStatus, so changing only the key never marks the record
-    ''' as Modified.
+    ''' as Changed.
     ''' </summary>
     Public Property TrkCargoBarCodeID() As Integer
         Get
@@ -203,9 +203,9 @@ Public Function SetService(ByVal objSvc As SysServer) As Boolean
             GoTo L1
         End If
 
-        ' The status becomes Unchanged only after every field has loaded, so loading never counts
+        ' The status becomes Loaded only after every field has loaded, so loading never counts
         ' as a change.
-        lObjStatus = SysObjStatusConstants.lConst_Status_Unchanged
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
         Return bResult
 L1:
         ClearData()
@@ -222,15 +222,15 @@ L1:
         If lKey < 0 Then lKey = lTrkCargoBarCodeID
         If lKey < 0 Then
             Return False
-        ElseIf lKey = lTrkCargoBarCodeID And lObjStatus = SysObjStatusConstants.lConst_Status_Unchanged Then
+        ElseIf lKey = lTrkCargoBarCodeID And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded Then
             lTrkCargoBarCodeID = -1
-            lObjStatus = SysObjStatusConstants.lConst_Status_New
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             Return True
         ElseIf LoadFromDB(lKey) = True Then
             ' Setting the ID to -1 keeps the copy from pointing at the source row. SaveToDB then
             ' fills in the new ID.
             lTrkCargoBarCodeID = -1
-            lObjStatus = SysObjStatusConstants.lConst_Status_New
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             Return True
         Else
             Return False
@@ -244,30 +244,30 @@ L1:
             Dim strSql As String
 
             Select Case lObjStatus
-                Case SysObjStatusConstants.lConst_Status_New
+                Case SysObjStatusConstants.SysObjStatusNew
                     strSql = GetInsertSQL()
 
                     ' A new ID must be above 0 to count as success. On failure the status stays
                     ' New, so the insert can be tried again.
                     lTrkCargoBarCodeID = G_objService.DB_GetInsertID(strSql, False)
                     If lTrkCargoBarCodeID > 0 Then
-                        lObjStatus = SysObjStatusConstants.lConst_Status_Unchanged
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
-                Case SysObjStatusConstants.lConst_Status_Modified
+                Case SysObjStatusConstants.SysObjStatusChanged
                     strSql = GetUpdateSQL()
 
                     If G_objService.DB_ExecUpdateSQL(strSql, False) = True Then
-                        lObjStatus = SysObjStatusConstants.lConst_Status_Unchanged
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
-                Case SysObjStatusConstants.lConst_Status_Unchanged
+                Case SysObjStatusConstants.SysObjStatusLoaded
                     Return True
                 ' This covers Deleted and any unknown state.
                 Case Else
@@ -297,7 +297,7 @@ L2:
             Dim strSql As String
             strSql = "Delete From TrkCargoBarCode Where TrkCargoBarCodeID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSql, False) = True Then
-                lObjStatus = SysObjStatusConstants.lConst_Status_Deleted
+                lObjStatus = SysObjStatusConstants.SysObjStatusDeleted
                 bResult = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -409,7 +409,7 @@ L0:
     ''' so the next save inserts.
     ''' </summary>
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-        lObjStatus = SysObjStatusConstants.lConst_Status_New
+        lObjStatus = SysObjStatusConstants.SysObjStatusNew
         lTrkCargoBarCodeID = -1
         lTrkCargoItemID = -1
         lOrderBillID = -1
@@ -427,16 +427,16 @@ L0:
 
     End Sub
     ''' <summary>
-    ''' Only Unchanged moves to Modified. New stays New, so an edited new object is still inserted,
+    ''' Only Loaded moves to Changed. New stays New, so an edited new object is still inserted,
     ''' and Deleted is left as it is.
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case SysObjStatusConstants.lConst_Status_New
-            Case SysObjStatusConstants.lConst_Status_Modified
-            Case SysObjStatusConstants.lConst_Status_Unchanged
-                lObjStatus = SysObjStatusConstants.lConst_Status_Modified
-            Case SysObjStatusConstants.lConst_Status_Deleted
+            Case SysObjStatusConstants.SysObjStatusNew
+            Case SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 

@@ -1,8 +1,8 @@
 Imports AWSysBase.SysConst
 
 ''' <summary>
-''' One TrkCargoItem row, tracked by ObjStatus. New_Row is inserted on save, Updated is updated, and
-''' Old is already stored. Field edits through the properties move Old to Updated.
+''' One TrkCargoItem row, tracked by ObjStatus. New is inserted on save, Changed is updated, and
+''' Loaded is already stored. Field edits through the properties move Loaded to Changed.
 ''' </summary>
 Public Class TrkCargoItem
     Inherits AWSysBase.SysBaseCargo
@@ -86,7 +86,7 @@ Public Class TrkCargoItem
     Dim dtRailWayStationDate As Date
 
     ''' <summary>
-    ''' A new object starts as a cleared row: key -1, status New_Row.
+    ''' A new object starts as a cleared row: key -1, status New.
     ''' </summary>
     Public Sub New()
         SetDefaultNew()
@@ -110,8 +110,8 @@ Public Class TrkCargoItem
             Return lObjStatus
         End Get
         Set(ByVal Value As SysObjStatusConstants)
-            ' This sets the status directly, without the rules in ChangeObjStatus. Setting Old on
-            ' an edited object makes SaveToDB skip it. Setting New_Row on a loaded one makes it
+            ' This sets the status directly, without the rules in ChangeObjStatus. Setting Loaded on
+            ' an edited object makes SaveToDB skip it. Setting New on a loaded one makes it
             ' insert a duplicate with a new key.
             If lObjStatus <> Value Then
                 lObjStatus = Value
@@ -145,7 +145,7 @@ Public Class TrkCargoItem
         End Get
         Set(ByVal Value As Integer)
             ' Each setter marks the object as changed only when the value really differs.
-            ' Assigning the same value keeps an Old object Old, so SaveToDB sends nothing.
+            ' Assigning the same value keeps a Loaded object Loaded, so SaveToDB sends nothing.
             If lOrderBillID <> Value Then
                 lOrderBillID = Value
                 ChangeObjStatus()
@@ -953,16 +953,16 @@ Public Class TrkCargoItem
             GoTo LoadFromDBError
         End If
 
-        ' The status is set to Old only after the fields were read directly into the private
+        ' The status is set to Loaded only after the fields were read directly into the private
         ' variables. Going through the properties would have called ChangeObjStatus on every
         ' field.
-        lObjStatus = SysObjStatusConstants.Old  'True 代表该变量源于数据库
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded  'True 代表该变量源于数据库
 
         Exit Function
 
 LoadFromDBError:
 
-        ' After a failed load the object is reset to an empty new row (key -1, status New_Row).
+        ' After a failed load the object is reset to an empty new row (key -1, status New).
         ' Values set before the call are lost.
         ClearData()
         ' Error text is added to what is already there, never replaced. Messages build up across
@@ -980,15 +980,15 @@ LoadFromDBError:
         End If
         If (lKey < 0) Then
             CopyFromDB = False
-        ElseIf ((lKey = lTrkCargoItemID) And (lObjStatus = SysObjStatusConstants.Old)) Then
+        ElseIf ((lKey = lTrkCargoItemID) And (lObjStatus = SysObjStatusConstants.SysObjStatusLoaded)) Then
             lTrkCargoItemID = -1
-            lObjStatus = SysObjStatusConstants.New_Row
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         ElseIf (LoadFromDB(lKey)) Then
             ' Setting the key to -1 marks the loaded values as not yet saved. GetInsertSQL leaves
             ' the key column out, so the database gives the copy its own key on save.
             lTrkCargoItemID = -1   '使得数据可以insert到数据库
-            lObjStatus = SysObjStatusConstants.New_Row
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         Else 'LoadFromDB加载数据出错
             CopyFromDB = False
@@ -1002,37 +1002,37 @@ LoadFromDBError:
         Dim strSQL As String
 
         If (G_objService.DB_IsConnect()) Then
-            ' The status chooses the statement. New_Row inserts, Updated updates by the current
-            ' key, and Old does nothing and returns True, so saving twice writes only once.
+            ' The status chooses the statement. New inserts, Changed updates by the current
+            ' key, and Loaded does nothing and returns True, so saving twice writes only once.
             ' Deleted, or any other value, is refused with an error.
             Select Case (lObjStatus)
-                Case SysObjStatusConstants.New_Row
+                Case SysObjStatusConstants.SysObjStatusNew
                     strSQL = GetInsertSQL()
                     ' DB_GetInsertID returns the key of the new row, and it is stored at once. If
-                    ' the result is zero or negative, the status stays New_Row, so the next
+                    ' the result is zero or negative, the status stays New, so the next
                     ' SaveToDB tries the insert again. In that case lTrkCargoItemID holds the
                     ' failed value, not -1.
                     lTrkCargoItemID = G_objService.DB_GetInsertID(strSQL, False)
                     If (lTrkCargoItemID > 0) Then
-                        lObjStatus = SysObjStatusConstants.Old
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo SaveToDBError
                     End If
 
-                Case SysObjStatusConstants.Updated
+                Case SysObjStatusConstants.SysObjStatusChanged
                     strSQL = GetUpdateSQL()
-                    ' The row is matched only by lTrkCargoItemID. The status becomes Old only when
+                    ' The row is matched only by lTrkCargoItemID. The status becomes Loaded only when
                     ' the update reports success, so a failed update can be saved again later.
                     If (G_objService.DB_ExecUpdateSQL(strSQL, False)) Then
-                        lObjStatus = SysObjStatusConstants.Old
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo SaveToDBError
                     End If
-                Case SysObjStatusConstants.Old
+                Case SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
                 Case Else
                     strErrorMsg = "当前对象状态错误!"
@@ -1075,7 +1075,7 @@ SaveToDBError:
         If (G_objService.DB_IsConnect()) Then
             strSQL = "Delete From TrkCargoItem Where TrkCargoItemID= " & lKey
             If (G_objService.DB_ExecUpdateSQL(strSQL, False)) Then
-                lObjStatus = SysObjStatusConstants.New_Row
+                lObjStatus = SysObjStatusConstants.SysObjStatusNew
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -1088,7 +1088,7 @@ SaveToDBError:
         End If
 
         ' This runs after any successful delete, even when lKey names a row other than this
-        ' object's own. All fields are wiped, the key becomes -1 and the status becomes New_Row.
+        ' object's own. All fields are wiped, the key becomes -1 and the status becomes New.
         ' If the delete fails, the error path is taken and the fields are kept.
         ClearData()
         Exit Function
@@ -1436,7 +1436,7 @@ LoadDataError:
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
         '2)清除数据=======================================
 
-        lObjStatus = SysObjStatusConstants.New_Row
+        lObjStatus = SysObjStatusConstants.SysObjStatusNew
 
         ' -1 is the "not saved" key that LoadFromDB, CopyFromDB and Delete look for.
         lTrkCargoItemID = -1
@@ -1514,18 +1514,18 @@ LoadDataError:
     End Sub
 
     ''' <summary>
-    ''' Only Old moves to Updated. A New_Row object stays New_Row however many fields are edited, so
-    ''' it is still inserted, not updated. An Updated object stays Updated. A Deleted object is not
+    ''' Only Loaded moves to Changed. A New object stays New however many fields are edited, so
+    ''' it is still inserted, not updated. A Changed object stays Changed. A Deleted object is not
     ''' changed here, so edits to it are never saved by SaveToDB.
     ''' </summary>
     Private Sub ChangeObjStatus()
         '记录状态变化
         Select Case (lObjStatus)
-            Case SysObjStatusConstants.New_Row
-            Case SysObjStatusConstants.Updated
-            Case SysObjStatusConstants.Old
-                lObjStatus = SysObjStatusConstants.Updated
-            Case SysObjStatusConstants.Deleted
+            Case SysObjStatusConstants.SysObjStatusNew
+            Case SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 

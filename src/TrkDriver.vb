@@ -1,8 +1,8 @@
 Imports AWSysBase
 Imports AWSysBase.SysConst
 ''' <summary>
-''' Record of one driver assigned to a freight order, with a dirty state: Init rows are inserted,
-''' Updated rows are updated, and Readed rows are left alone on save.
+''' Record of one driver assigned to a freight order, with a dirty state: New rows are inserted,
+''' Changed rows are updated, and Loaded rows are left alone on save.
 ''' </summary>
 Public Class TrkDriver
 	Inherits SysBaseCargo
@@ -44,7 +44,7 @@ Public Class TrkDriver
 		End Get
 		Set(lValue As SysObjStatusConstants)
 			' Setting the state bypasses ChangeObjStatus, so callers can force any state,
-			' including back to Readed.
+			' including back to Loaded.
 			If lObjStatus <> lValue Then
 				lObjStatus = lValue
 			End If
@@ -260,11 +260,11 @@ Public Class TrkDriver
 		End If
 
 		' This is set last because LoadDataFromDB writes the fields directly, bypassing
-		' ChangeObjStatus. The state after a load is always Readed.
-		lObjStatus = SysObjStatusConstants.SysObjStatusReaded
+		' ChangeObjStatus. The state after a load is always Loaded.
+		lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
 		Exit Function
 L1:
-		' A failed load wipes every field and resets the ID to -1 and the state to Init. The
+		' A failed load wipes every field and resets the ID to -1 and the state to New. The
 		' previous contents are lost.
 		Call ClearData(False)
 		strErrorMsg = strErrorMsg & ErrorToString()
@@ -282,17 +282,17 @@ L1:
 
 		' This object already holds that row unchanged, so the database is not read again. The ID
 		' goes to -1 as after a reload.
-		If lKey = lTrkDriverID And lObjStatus = SysObjStatusConstants.SysObjStatusReaded Then
+		If lKey = lTrkDriverID And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded Then
 			lTrkDriverID = -1
-			lObjStatus = SysObjStatusConstants.SysObjStatusInit
+			lObjStatus = SysObjStatusConstants.SysObjStatusNew
 			Return True
 		End If
 
-		' The loaded row becomes a template. The ID goes to -1 and the state to Init, so the next
+		' The loaded row becomes a template. The ID goes to -1 and the state to New, so the next
 		' SaveToDB inserts a new row with the same values.
 		If LoadFromDB(lKey) = True Then
 			lTrkDriverID = -1
-			lObjStatus = SysObjStatusConstants.SysObjStatusInit
+			lObjStatus = SysObjStatusConstants.SysObjStatusNew
 			Return True
 		Else
 			Return False
@@ -307,23 +307,23 @@ L1:
 			' The state alone decides between insert and update. Setting ObjStatus directly forces
 			' either path.
 			Select Case lObjStatus
-				Case SysObjStatusConstants.SysObjStatusInit
+				Case SysObjStatusConstants.SysObjStatusNew
 					strSQL = GetInsertSQL()
 					' The new key comes back from the insert. A result of 0 or below counts as
 					' failure, even though the insert statement has already run.
 					lTrkDriverID = G_objService.DB_GetInsertID(strSQL, False)
 					If lTrkDriverID > 0 Then
-						lObjStatus = SysObjStatusConstants.SysObjStatusReaded
+						lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
 						SaveToDB = True
 						Exit Function
 					Else
 						strErrorMsg = "新增数据错误!"
 						GoTo L2
 					End If
-				Case SysObjStatusConstants.SysObjStatusUpdated
+				Case SysObjStatusConstants.SysObjStatusChanged
 					strSQL = GetUpdateSQL()
 					If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
-						lObjStatus = SysObjStatusConstants.SysObjStatusReaded
+						lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
 						SaveToDB = True
 						Exit Function
 					Else
@@ -331,7 +331,7 @@ L1:
 						GoTo L2
 					End If
 				' Nothing has changed since the load or the last save, so no SQL is sent.
-				Case SysObjStatusConstants.SysObjStatusReaded
+				Case SysObjStatusConstants.SysObjStatusLoaded
 					SaveToDB = True
 					Exit Function
 				Case Else
@@ -367,7 +367,7 @@ L2:
 		If G_objService.DB_IsConnect = True Then
 			strSQL = "Delete From TrkDriver Where TrkDriverID= " & CStr(lKey)
 			If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
-				lObjStatus = SysObjStatusConstants.SysObjStatusInit
+				lObjStatus = SysObjStatusConstants.SysObjStatusNew
 				Delete = True
 			Else
 				strErrorMsg = "删除数据错误!"
@@ -451,7 +451,7 @@ L0:
 		strSQL = strSQL & "DriverLatitude=" & G_objService.SB_FormatSQLNumber(cDriverLatitude) & ","		'司机纬度 DriverLatitude
 		strSQL = strSQL & "DriverLocation='" & G_objService.SB_FormatSQLString(strDriverLocation) & "'"		'司机地址 DriverLocation
 		' The row is chosen by the current TrkDriverID. Changing TrkDriverID does not mark the
-		' object Updated.
+		' object Changed.
 		strSQL = strSQL & " Where TrkDriverID=" & CStr(lTrkDriverID)
 
 		Return strSQL
@@ -498,7 +498,7 @@ L0:
 	End Function
 
 	Public Sub ClearData(Optional bCopy As Boolean=False)
-		lObjStatus = SysObjStatusConstants.SysObjStatusInit
+		lObjStatus = SysObjStatusConstants.SysObjStatusNew
 		' -1 is the "no row" sentinel that LoadFromDB, CopyFromDB and Delete test with < 0.
 		lTrkDriverID = -1
 		lOrderBillID = -1		'订单编号
@@ -523,16 +523,16 @@ L0:
 	End Sub
 
 	''' <summary>
-	''' Only a Readed object becomes Updated. An Init object stays Init, so edits to a never-saved
+	''' Only a Loaded object becomes Changed. A New object stays New, so edits to a never-saved
 	''' or copied record still end in an insert, not an update.
 	''' </summary>
 	Private Sub ChangeObjStatus()
 		Select Case lObjStatus
-			Case SysObjStatusConstants.SysObjStatusInit
-			Case SysObjStatusConstants.SysObjStatusUpdated
-			Case SysObjStatusConstants.SysObjStatusReaded
-				lObjStatus = SysObjStatusConstants.SysObjStatusUpdated
 			Case SysObjStatusConstants.SysObjStatusNew
+			Case SysObjStatusConstants.SysObjStatusChanged
+			Case SysObjStatusConstants.SysObjStatusLoaded
+				lObjStatus = SysObjStatusConstants.SysObjStatusChanged
+			Case SysObjStatusConstants.SysObjStatusDeleted
 		End Select
 	End Sub
 End Class

@@ -1,6 +1,6 @@
 ''' <summary>
-''' One row of the TrkPallet table. The status tracks whether the row must be inserted (NEW),
-''' updated (CHANGE) or left alone (LOAD) on the next save.
+''' One row of the TrkPallet table. The status tracks whether the row must be inserted (New),
+''' updated (Changed) or left alone (Loaded) on the next save.
 ''' </summary>
 Public Class TrkPallet
     Inherits AWSysBase.SysBaseCargo
@@ -26,7 +26,7 @@ Public Class TrkPallet
     Private strCheckPersonNo As String
     Private dtCheckDate As Date
     ''' <summary>
-    ''' A new object starts as NEW with ID -1, so saving it inserts a row.
+    ''' A new object starts as New with ID -1, so saving it inserts a row.
     ''' </summary>
     Public Sub New()
         SetDefaultNew()
@@ -77,7 +77,7 @@ Public Class TrkPallet
         End Get
         Set(ByVal Value As Integer)
             ' A setter marks the record changed only when the value really differs, so assigning
-            ' the same value again keeps it LOAD.
+            ' the same value again keeps it Loaded.
             If lOrderBillID <> Value Then
                 lOrderBillID = Value
                 ChangeObjStatus()
@@ -275,7 +275,7 @@ Public Class TrkPallet
     End Property
     ''' <summary>
     ''' Reads the row for lKey, or for the current ID when lKey is omitted. Any failure clears every
-    ''' field and resets the status to NEW, so no half-loaded record is kept.
+    ''' field and resets the status to New, so no half-loaded record is kept.
     ''' </summary>
     Public Function LoadFromDB(Optional ByVal lKey As Integer = -1) As Boolean
         On Error GoTo L1
@@ -294,9 +294,9 @@ Public Class TrkPallet
             strErrorMsg = "没有数据库联结!"
             GoTo L1
         End If
-        ' Status becomes LOAD only after the read succeeds. LoadDataFromDB writes the fields
+        ' Status becomes Loaded only after the read succeeds. LoadDataFromDB writes the fields
         ' directly, so loading never marks the record as changed.
-        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_LOAD
+        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
         Exit Function
 L1:
         Call ClearData()
@@ -314,22 +314,22 @@ L1:
         If lKey < 0 Then lKey = lTrkPalletID
         If lKey < 0 Then
             CopyFromDB = False
-        ElseIf lKey = lTrkPalletID And lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_LOAD Then
+        ElseIf lKey = lTrkPalletID And lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded Then
             lTrkPalletID = -1
-            lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_NEW
+            lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         ElseIf LoadFromDB(lKey) Then
             ' -1 marks the copy as not yet stored, so it cannot be mistaken for the row it came
             ' from.
             lTrkPalletID = -1
-            lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_NEW
+            lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         Else
             Return False
         End If
     End Function
     ''' <summary>
-    ''' What is written depends on the status: NEW inserts, CHANGE updates, and LOAD writes nothing.
+    ''' What is written depends on the status: New inserts, Changed updates, and Loaded writes nothing.
     ''' Any other status, DELETE included, is an error.
     ''' </summary>
     Public Function SaveToDB() As Boolean
@@ -338,22 +338,22 @@ L1:
         If G_objService.DB_IsConnect Then
             Dim strSql As String
             Select Case lObjStatus
-                Case AWSysBase.SysConst.SysObjStatusConstants.OBJS_NEW
+                Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
                     strSql = GetInsertSQL()
                     ' A returned ID of zero or less is treated as a failed insert.
                     lTrkPalletID = G_objService.DB_GetInsertID(strSql, False)
                     If lTrkPalletID > 0 Then
-                        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_LOAD
+                        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                         GoTo L0
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
-                Case AWSysBase.SysConst.SysObjStatusConstants.OBJS_CHANGE
+                Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusChanged
                     strSql = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSql, False) Then
-                        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_LOAD
+                        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                         GoTo L0
                     Else
@@ -362,7 +362,7 @@ L1:
                     End If
                 ' Nothing has changed since the last load or save, so success needs no database
                 ' call.
-                Case AWSysBase.SysConst.SysObjStatusConstants.OBJS_LOAD
+                Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
                     'save nothing
                     SaveToDB = True
                     GoTo L0
@@ -404,8 +404,8 @@ L2:
             Dim strSQL As String
             strSQL = "Delete From TrkPallet Where TrkPalletID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                ' This status is replaced by NEW in ClearData below.
-                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_DELETE
+                ' This status is replaced by New in ClearData below.
+                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusDeleted
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -416,8 +416,8 @@ L2:
             strErrorMsg = "没有数据库联结!"
             GoTo L1
         End If
-        ' ClearData sets status back to NEW and the ID to -1, so after a successful delete the
-        ' object is a blank new record, not OBJS_DELETE.
+        ' ClearData sets status back to New and the ID to -1, so after a successful delete the
+        ' object is a blank new record, not Deleted.
         Call ClearData()
         Exit Function
 L1:
@@ -544,11 +544,11 @@ L0:
         GetInsertSQL = strSql
     End Function
     ''' <summary>
-    ''' Resets the object to a blank NEW record: IDs -1, quantities and flags 0, text empty, dates
+    ''' Resets the object to a blank New record: IDs -1, quantities and flags 0, text empty, dates
     ''' 1900-01-01.
     ''' </summary>
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_NEW
+        lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
         lTrkPalletID = -1
         lOrderBillID = -1
         strPalletFlowCode = ""
@@ -575,16 +575,16 @@ L0:
         ClearData()
     End Sub
     ''' <summary>
-    ''' Only LOAD moves to CHANGE. A NEW record stays NEW so SaveToDB still inserts it, and CHANGE
+    ''' Only Loaded moves to Changed. A New record stays New so SaveToDB still inserts it, and Changed
     ''' or DELETE are left as they are.
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case AWSysBase.SysConst.SysObjStatusConstants.OBJS_NEW
-            Case AWSysBase.SysConst.SysObjStatusConstants.OBJS_CHANGE
-            Case AWSysBase.SysConst.SysObjStatusConstants.OBJS_LOAD
-                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.OBJS_CHANGE
-            Case AWSysBase.SysConst.SysObjStatusConstants.OBJS_DELETE
+            Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusNew
+            Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case AWSysBase.SysConst.SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 End Class

@@ -70,7 +70,7 @@ Public Class TrkPalletDtl
         End Get
         Set(ByVal value As Integer)
             ' The key is not tracked by ChangeObjStatus, yet GetUpdateSQL puts it in the Where
-            ' clause. Changing it on an OBJ_CHANGED object sends the next update to the row with
+            ' clause. Changing it on a Changed object sends the next update to the row with
             ' the new key.
             lTrkPalletDtlID = value
         End Set
@@ -203,7 +203,7 @@ Public Class TrkPalletDtl
         End If
         ' The status is set here because the direct field writes did not touch it. A fresh load
         ' counts as saved.
-        lObjStatus = SysConst.SysObjStatusConstants.OBJ_SAVED
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
         Exit Function
 LoadFromDB_Err:
         Call ClearData(False)
@@ -216,15 +216,15 @@ LoadFromDB_Err:
     '拷贝数据从另一个对象
     Public Function CopyFromDB(Optional ByVal lKey As Integer = -1) As Boolean
         If lKey < 0 Then lKey = lTrkPalletDtlID
-        ' An object in OBJ_CHANGED state with the same key takes the reload branch below, so its
+        ' An object in Changed state with the same key takes the reload branch below, so its
         ' unsaved edits are replaced by the stored row before it becomes a copy.
         CopyFromDB = False
         If lKey < 0 Then
             '没有数据
             CopyFromDB = False
-        ElseIf lKey = lTrkPalletDtlID And lObjStatus = SysConst.SysObjStatusConstants.OBJ_SAVED Then
+        ElseIf lKey = lTrkPalletDtlID And lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded Then
             '主键相同，并处在已存盘状态，则直接作为新对象
-            lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             ' The fields already match the saved row, so nothing is reloaded. The key goes to -1
             ' until SaveToDB stores the new insert ID, and the next save inserts a second row.
             lTrkPalletDtlID = -1
@@ -232,9 +232,9 @@ LoadFromDB_Err:
         ElseIf LoadFromDB(lKey) Then
             '从数据库中读取新的数据
             lTrkPalletDtlID = -1
-            ' LoadFromDB left the status OBJ_SAVED and the source key in place. Clearing both
+            ' LoadFromDB left the status Loaded and the source key in place. Clearing both
             ' makes the next SaveToDB insert a new row instead of updating the source row.
-            lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         Else
             '数据库中也不存在
@@ -251,39 +251,39 @@ LoadFromDB_Err:
         '联接数据库
         SaveToDB = False
         If G_objService.DB_IsConnect() Then
-            ' The status alone picks the statement. OBJ_NEW inserts, OBJ_CHANGED updates, and
-            ' OBJ_SAVED succeeds without touching the database.
+            ' The status alone picks the statement. New inserts, Changed updates, and
+            ' Loaded succeeds without touching the database.
             Select Case lObjStatus
-                Case SysConst.SysObjStatusConstants.OBJ_NEW
+                Case SysConst.SysObjStatusConstants.SysObjStatusNew
                     '新增
                     strSQL = Me.GetInsertSQL()
                     ' The insert leaves out the key column and takes the new key from
                     ' DB_GetInsertID. A result of zero or less counts as failure; that value stays
-                    ' in the key and the status stays OBJ_NEW.
+                    ' in the key and the status stays New.
                     lTrkPalletDtlID = G_objService.DB_GetInsertID(strSQL, False)
                     If lTrkPalletDtlID > 0 Then
-                        lObjStatus = SysConst.SysObjStatusConstants.OBJ_SAVED
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo SaveToDB_Err
                     End If
 
-                Case SysConst.SysObjStatusConstants.OBJ_CHANGED
+                Case SysConst.SysObjStatusConstants.SysObjStatusChanged
                     '更新
                     strSQL = Me.GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                        lObjStatus = SysConst.SysObjStatusConstants.OBJ_SAVED
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo SaveToDB_Err
                     End If
 
-                Case SysConst.SysObjStatusConstants.OBJ_SAVED
+                Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
 
-                ' OBJ_DELETED lands here, and property changes never move an object out of that
+                ' Deleted lands here, and property changes never move an object out of that
                 ' state.
                 Case Else '不可能
                     strErrorMsg = "当前对象状态错误!"
@@ -319,7 +319,7 @@ SaveToDB_Err:
             strSQL = "Delete From TrkPalletDtl Where TrkPalletDtlID= " & lKey
             ' On failure the fields stay as they were; only a successful delete reaches ClearData.
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -418,7 +418,7 @@ LoadDataFromDB_Err:
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
         ' Resets to an unsaved blank: keys -1, quantities and status 0, strings empty, date
         ' 1900-01-01. strErrorMsg is left as it was.
-        lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
         lTrkPalletDtlID = -1 '货物明细ID
         lTrkPalletID = -1 '货盘打包ID
         lTrkCargoItemID = -1 '货物项目ID
@@ -437,18 +437,18 @@ LoadDataFromDB_Err:
 
     '根据条件改变对象状态
     Private Sub ChangeObjStatus()
-        ' Only OBJ_SAVED moves to OBJ_CHANGED. A new object stays OBJ_NEW so SaveToDB still
+        ' Only Loaded moves to Changed. A new object stays New so SaveToDB still
         ' inserts.
         Select Case lObjStatus
-            Case SysConst.SysObjStatusConstants.OBJ_NEW
+            Case SysConst.SysObjStatusConstants.SysObjStatusNew
                 '新建未存盘
 
-            Case SysConst.SysObjStatusConstants.OBJ_CHANGED
+            Case SysConst.SysObjStatusConstants.SysObjStatusChanged
 
-            Case SysConst.SysObjStatusConstants.OBJ_SAVED
-                lObjStatus = SysConst.SysObjStatusConstants.OBJ_CHANGED
+            Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusChanged
 
-            Case SysConst.SysObjStatusConstants.OBJ_DELETED
+            Case SysConst.SysObjStatusConstants.SysObjStatusDeleted
                 '已经删除
         End Select
     End Sub

@@ -762,7 +762,7 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Only a Loaded record turns into Changed here. Nothing, New, Changed and cSysOjbCopy are left
+    ''' Only a Loaded record turns into Changed here. Nothing, New, Changed and cSysObjCopy are left
     ''' as they are. Edits to a fresh or cleared object therefore do not make it savable, so set
     ''' ObjStatus to cSysObjNew first.
     ''' </summary>
@@ -772,7 +772,7 @@ L0:
             Case SysConst.cSysObjChanged
             Case SysConst.cSysObjLoaded
                 lObjStatus = SysConst.cSysObjChanged
-            Case SysConst.cSysOjbCopy
+            Case SysConst.cSysObjCopy
         End Select
     End Sub
 

@@ -242,9 +242,9 @@ Public Class TrkStockBarCode
             strErrorMsg = "没有数据库联结!"
             GoTo ErrorHandler
         End If
-        ' The status becomes normal only after a successful read, so a following SaveToDB does
+        ' The status becomes loaded only after a successful read, so a following SaveToDB does
         ' nothing until a property changes.
-        lObjStatus = SysObjStatusConstants.SysObjStatusNormal
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
         Exit Function
 
 ErrorHandler:
@@ -281,7 +281,7 @@ ErrorHandler:
         ' When the requested key is the one already held and the object is unchanged, no
         ' database read is made. The status becomes new and the key -1. SaveToDB then inserts
         ' the row and takes the key that the database returns.
-        If lKey = lTrkStockBarCodeID And lObjStatus = SysObjStatusConstants.SysObjStatusNormal Then
+        If lKey = lTrkStockBarCodeID And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded Then
             lTrkStockBarCodeID = -1
             lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
@@ -320,20 +320,20 @@ ErrorHandler:
                 Case SysObjStatusConstants.SysObjStatusNew
                     strSQL = GetInsertSQL()
                     ' The key field takes the value returned for the insert. Only a value
-                    ' above zero counts as success and makes the object normal.
+                    ' above zero counts as success and makes the object loaded.
                     lTrkStockBarCodeID = G_objService.DB_GetInsertID(strSQL, False)
                     If lTrkStockBarCodeID > 0 Then
-                        lObjStatus = SysObjStatusConstants.SysObjStatusNormal
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo ErrorHandler
                     End If
 
-                Case SysObjStatusConstants.SysObjStatusUpdate
+                Case SysObjStatusConstants.SysObjStatusChanged
                     strSQL = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) = True Then
-                        lObjStatus = SysObjStatusConstants.SysObjStatusNormal
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "更新数据错误!"
@@ -341,7 +341,7 @@ ErrorHandler:
                     End If
 
                 ' An unchanged object needs no database work and counts as a successful save.
-                Case SysObjStatusConstants.SysObjStatusNormal
+                Case SysObjStatusConstants.SysObjStatusLoaded
                     Return True
 
                 Case Else
@@ -554,13 +554,13 @@ ErrorHandler:
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
             Case SysObjStatusConstants.SysObjStatusNew
-            ' Only a normal object moves to update. A new object stays new, so later edits are
+            ' Only a loaded object moves to update. A new object stays new, so later edits are
             ' still saved by an insert. A null object keeps its status, and SaveToDB then
             ' rejects it in Case Else.
-            Case SysObjStatusConstants.SysObjStatusUpdate
-            Case SysObjStatusConstants.SysObjStatusNormal
-                lObjStatus = SysObjStatusConstants.SysObjStatusUpdate
-            Case SysObjStatusConstants.SysObjStatusNull
+            Case SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 

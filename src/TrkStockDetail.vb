@@ -2,8 +2,8 @@ Imports AWSysBase
 Imports System.Math
 ''' <summary>
 ''' Holds one TrkStockDetail row. The status field drives SaveToDB: New inserts, Changed updates,
-''' and Ready writes nothing. Every property setter except TrkStockDetailID and ObjStatus moves
-''' Ready to Changed.
+''' and Loaded writes nothing. Every property setter except TrkStockDetailID and ObjStatus moves
+''' Loaded to Changed.
 ''' </summary>
 Public Class TrkStockDetail
     Inherits SysBaseCargo
@@ -88,7 +88,7 @@ Public Class TrkStockDetail
         End Get
         Set(ByVal value As SysConst.SysObjStatusConstants)
             ' This assignment bypasses ChangeObjStatus, so callers can force any state, including
-            ' Ready after their own save.
+            ' Loaded after their own save.
             If lObjStatus <> value Then
                 lObjStatus = value
             End If
@@ -106,7 +106,7 @@ Public Class TrkStockDetail
 
     ''' <summary>
     ''' Changing the key does not mark the object Changed. An update is keyed on this value, so
-    ''' setting it on a Ready object and then saving writes nothing.
+    ''' setting it on a Loaded object and then saving writes nothing.
     ''' </summary>
     Public Property TrkStockDetailID() As Integer
         Get
@@ -125,7 +125,7 @@ Public Class TrkStockDetail
         End Get
         Set(ByVal value As Integer)
             ' The status changes only when the value really differs, so assigning the same value
-            ' keeps a Ready object clean. The other setters below follow the same rule.
+            ' keeps a Loaded object clean. The other setters below follow the same rule.
             If lTrkTransItemID <> value Then
                 lTrkTransItemID = value
                 ChangeObjStatus()
@@ -486,9 +486,9 @@ Public Class TrkStockDetail
             GoTo L1
         End If
 
-        ' Ready is set only after a successful load, so a freshly loaded object saves nothing
+        ' Loaded is set only after a successful load, so a freshly loaded object saves nothing
         ' until a property changes.
-        lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusReady
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
 
         Return bReturn
 
@@ -513,9 +513,9 @@ L1:
 
         ' This shortcut skips the database when the same row is already loaded and unedited. A
         ' Changed object with the same key is reloaded instead, which discards its edits.
-        If lKey = lTrkStockDetailID And lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusReady Then
+        If lKey = lTrkStockDetailID And lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded Then
             lTrkStockDetailID = -1
-            lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusNew
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         End If
 
@@ -524,15 +524,15 @@ L1:
         ' The ID is reset after loading. Example: after copying row 42 the ID is -1, and the next
         ' save inserts and stores the new ID the database returns.
         lTrkStockDetailID = -1
-        lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusNew
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
 
         Return True
 
     End Function
 
     ''' <summary>
-    ''' Returns True without touching the database when the status is Ready. Any status other than
-    ''' New, Changed or Ready fails with an error message.
+    ''' Returns True without touching the database when the status is Loaded. Any status other than
+    ''' New, Changed or Loaded fails with an error message.
     ''' </summary>
     Public Function SaveToDB() As Boolean
         On Error GoTo L2
@@ -541,7 +541,7 @@ L1:
             Dim strSQL As String
 
             Select Case lObjStatus
-                Case SysConst.SysObjStatusConstants.sysObjStatusNew
+                Case SysConst.SysObjStatusConstants.SysObjStatusNew
                     strSQL = GetInsertSQL()
 
                     ' The ID comes from the insert itself. If it is zero or negative, the status
@@ -549,26 +549,26 @@ L1:
                     lTrkStockDetailID = G_objService.DB_GetInsertID(strSQL, False)
 
                     If lTrkStockDetailID > 0 Then
-                        lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusReady
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
 
-                Case SysConst.SysObjStatusConstants.sysObjStatusChanged
+                Case SysConst.SysObjStatusConstants.SysObjStatusChanged
                     strSQL = GetUpdateSQL()
                     ' The update is keyed on the current ID, so an object that reached Changed
                     ' without a valid ID affects no row.
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                        lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusReady
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
 
-                Case SysConst.SysObjStatusConstants.sysObjStatusReady
+                Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
                     Return True
 
                 Case Else
@@ -609,7 +609,7 @@ L2:
             ' After a successful delete the whole object is cleared, even when the key passed in
             ' is not the one held here.
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusNew
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
                 bReturn1 = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -926,7 +926,7 @@ L0:
     ''' missing. Amounts and types reset to zero.
     ''' </summary>
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-        lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusNew
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
 
         lTrkStockDetailID = -1
 
@@ -985,19 +985,19 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Only Ready becomes Changed. A New object stays New so it is still inserted, and an object
+    ''' Only Loaded becomes Changed. A New object stays New so it is still inserted, and an object
     ''' already Changed or marked Delete keeps its status.
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case SysConst.SysObjStatusConstants.sysObjStatusNew
+            Case SysConst.SysObjStatusConstants.SysObjStatusNew
 
-            Case SysConst.SysObjStatusConstants.sysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusChanged
 
-            Case SysConst.SysObjStatusConstants.sysObjStatusReady
-                lObjStatus = SysConst.SysObjStatusConstants.sysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusChanged
 
-            Case SysConst.SysObjStatusConstants.sysObjStatusDelete
+            Case SysConst.SysObjStatusConstants.SysObjStatusDeleted
 
         End Select
 

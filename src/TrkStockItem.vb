@@ -472,7 +472,7 @@ Public Class TrkStockItem
             GoTo L1
         End If
         ' Only the success path reaches this line, because the Else branch jumps to L1.
-        lObjStatus = SysObjStatusConstants.SysObjStatusSaved
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
         Exit Function
 L1:
         Call ClearData(False)
@@ -492,7 +492,7 @@ L1:
         End If
         If lKey < 0 Then
             CopyFromDB = False
-        ElseIf (lKey = lTrkStockItemID And lObjStatus = SysObjStatusConstants.SysObjStatusSaved) Then
+        ElseIf (lKey = lTrkStockItemID And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded) Then
             lTrkStockItemID = -1
             lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
@@ -530,7 +530,7 @@ L1:
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
-                    lObjStatus = SysObjStatusConstants.SysObjStatusSaved
+                    lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
                 Case SysObjStatusConstants.SysObjStatusChanged
                     strSQL = GetUpdateSQL()
@@ -542,10 +542,10 @@ L1:
                     End If
                     ' On a failed update the jump skips this line, so the status stays Changed and
                     ' a later save tries the update again.
-                    lObjStatus = SysObjStatusConstants.SysObjStatusSaved
+                    lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
 
-                Case SysObjStatusConstants.SysObjStatusSaved
+                Case SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
                     Exit Function
                 Case Else
@@ -856,9 +856,9 @@ L0:
         Select Case (lObjStatus)
             Case SysObjStatusConstants.SysObjStatusNew
             Case SysObjStatusConstants.SysObjStatusChanged
-            Case SysObjStatusConstants.SysObjStatusSaved
+            Case SysObjStatusConstants.SysObjStatusLoaded
                 lObjStatus = SysObjStatusConstants.SysObjStatusChanged
-            Case SysObjStatusConstants.SysObjStatusEmpty
+            Case SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 

@@ -4,7 +4,7 @@ Imports AWSysBase
 Imports AWSysBase.SysConst
 ''' <summary>
 ''' One freight transport bill row of table TrkTransBill. ObjStatus drives SaveToDB: New inserts,
-''' Edite updates, Browse writes nothing. A TrkTransBillID of -1 means no row is bound yet.
+''' Changed updates, Loaded writes nothing. A TrkTransBillID of -1 means no row is bound yet.
 ''' </summary>
 Public Class TrkTransBill
     Inherits SysBaseCargo
@@ -64,7 +64,7 @@ Public Class TrkTransBill
     End Function
 
     ''' <summary>
-    ''' The setter stores any state without checking the transition. Setting Browse after real edits
+    ''' The setter stores any state without checking the transition. Setting Loaded after real edits
     ''' makes SaveToDB skip the write.
     ''' </summary>
     Public Property ObjStatus() As SysObjStatusConstants
@@ -89,7 +89,7 @@ Public Class TrkTransBill
 
     ''' <summary>
     ''' This setter does not call ChangeObjStatus, so changing the ID alone never triggers an
-    ''' update. The ID is also the WHERE key of the update, so changing it while in Edite points the
+    ''' update. The ID is also the WHERE key of the update, so changing it while in Changed points the
     ''' update at another row.
     ''' </summary>
     Public Property TrkTransBillID() As Integer
@@ -191,7 +191,7 @@ Public Class TrkTransBill
 
     ''' <summary>
     ''' Like every data setter, this one calls ChangeObjStatus only when the value really differs.
-    ''' Assigning the current value leaves a loaded bill in Browse.
+    ''' Assigning the current value leaves a loaded bill in Loaded.
     ''' </summary>
     Public Property TransBillPkgQty() As Decimal
         Get
@@ -458,7 +458,7 @@ Public Class TrkTransBill
     End Property
 
     ''' <summary>
-    ''' Loads one row and leaves the bill in Browse. A negative key falls back to the current ID,
+    ''' Loads one row and leaves the bill in Loaded. A negative key falls back to the current ID,
     ''' and a still-negative one returns False before any message is set. Any failure clears all
     ''' fields, which resets the status to New and the ID to -1. The old field values are not kept.
     ''' </summary>
@@ -487,8 +487,8 @@ Public Class TrkTransBill
         End If
 
         ' LoadDataFromDB writes the fields directly and bypasses the setters, so the status has to
-        ' be set to Browse here.
-        lObjStatus = SysObjStatusConstants.StateBrowse
+        ' be set to Loaded here.
+        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
         Exit Function
 L1:
         ClearData(False)
@@ -505,9 +505,9 @@ L1:
 
         If lKey < 0 Then
             CopyFromDB = False
-        ElseIf lKey = lTrkTransBillID And lObjStatus = SysObjStatusConstants.StateBrowse Then
+        ElseIf lKey = lTrkTransBillID And lObjStatus = SysObjStatusConstants.SysObjStatusLoaded Then
             lTrkTransBillID = -1
-            lObjStatus = SysObjStatusConstants.StateNew
+            lObjStatus = SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
         Else
             ' A failed load leaves the object cleared, not holding its previous data.
@@ -515,7 +515,7 @@ L1:
                 ' -1 drops the link to the source row, and New makes SaveToDB insert instead of
                 ' update.
                 lTrkTransBillID = -1
-                lObjStatus = SysObjStatusConstants.StateNew
+                lObjStatus = SysObjStatusConstants.SysObjStatusNew
                 CopyFromDB = True
             Else
                 CopyFromDB = False
@@ -524,8 +524,8 @@ L1:
     End Function
 
     ''' <summary>
-    ''' Returns True with no database access when the state is Browse. Any state other than New,
-    ''' Edite or Browse is refused with an error.
+    ''' Returns True with no database access when the state is Loaded. Any state other than New,
+    ''' Changed or Loaded is refused with an error.
     ''' </summary>
     Public Function SaveToDB() As Boolean
         On Error GoTo L2
@@ -534,14 +534,14 @@ L1:
 
         If G_objService.DB_IsConnect() Then
             Select Case lObjStatus
-                Case SysObjStatusConstants.StateNew
+                Case SysObjStatusConstants.SysObjStatusNew
                     strSQL = GetInsertSQL()
                     ' The returned value is stored even when it is not positive. After a failed
                     ' insert the ID holds that value and the state stays New, so calling SaveToDB
                     ' again tries another insert.
                     lTrkTransBillID = G_objService.DB_GetInsertID(strSQL, False)
                     If lTrkTransBillID > 0 Then
-                        lObjStatus = SysObjStatusConstants.StateBrowse
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                         Exit Function
                     Else
@@ -550,17 +550,17 @@ L1:
                     End If
                 ' Updates every column from memory, not just the changed ones, for the row
                 ' matching lTrkTransBillID.
-                Case SysObjStatusConstants.StateEdite
+                Case SysObjStatusConstants.SysObjStatusChanged
                     strSQL = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                        lObjStatus = SysObjStatusConstants.StateBrowse
+                        lObjStatus = SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                         Exit Function
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
-                Case SysObjStatusConstants.StateBrowse
+                Case SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
                     Exit Function
                 Case Else
@@ -600,7 +600,7 @@ L2:
             strSQL = "Delete From TrkTransBill Where TrkTransBillID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
                 ' ClearData below sets this state again, along with ID -1.
-                lObjStatus = SysObjStatusConstants.StateNew
+                lObjStatus = SysObjStatusConstants.SysObjStatusNew
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -622,7 +622,7 @@ L1:
     ''' <summary>
     ''' Returns False with no error text when no row matches, so the caller's message then holds
     ''' only ErrorToString. Assigns the fields directly so that loading never flips the status to
-    ''' Edite.
+    ''' Changed.
     ''' </summary>
     Private Function LoadDataFromDB(ByVal lKey As Integer) As Boolean
         On Error GoTo L0
@@ -807,7 +807,7 @@ L0:
     ''' 1900-01-01, and that value is what gets saved if the dates are never set.
     ''' </summary>
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-        lObjStatus = SysObjStatusConstants.StateNew
+        lObjStatus = SysObjStatusConstants.SysObjStatusNew
         lTrkTransBillID = -1
         lOrderBillID = -1
         lTrkCarBillID = -1
@@ -845,16 +845,16 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Only Browse moves to Edite. New stays New, so edits to an unsaved or copied bill still end
-    ''' in an insert. Edite and SysObjStatusDELETE are left unchanged.
+    ''' Only Loaded moves to Changed. New stays New, so edits to an unsaved or copied bill still end
+    ''' in an insert. Changed and Deleted are left unchanged.
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case SysObjStatusConstants.StateNew
-            Case SysObjStatusConstants.StateEdite
-            Case SysObjStatusConstants.StateBrowse
-                lObjStatus = SysObjStatusConstants.StateEdite
-            Case SysObjStatusConstants.SysObjStatusDELETE
+            Case SysObjStatusConstants.SysObjStatusNew
+            Case SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysObjStatusConstants.SysObjStatusChanged
+            Case SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 End Class

@@ -5,8 +5,8 @@ Imports AWSysBase.SysConst.SysObjStatusConstants
 Imports AWSysBase.SysError
 
 ''' <summary>
-''' One line item of a truck transport bill. Setters move UNCHANGE to CHANGED, LoadFromDB and
-''' successful saves set UNCHANGE, CopyFromDB sets NEW, and SaveToDB chooses insert or update from
+''' One line item of a truck transport bill. Setters move Loaded to Changed, LoadFromDB and
+''' successful saves set Loaded, CopyFromDB sets New, and SaveToDB chooses insert or update from
 ''' that status. All database work goes through the inherited G_objService, which SetService
 ''' replaces only when the new service is connected.
 ''' </summary>
@@ -14,7 +14,7 @@ Public Class TrkTransItem
     Inherits AWSysBase.SysBaseCargo
 
     'Default Property Values:
-    Const m_def_ObjStatus = 0
+    Const m_def_ObjStatus = SysObjStatusNew
     Const m_def_ErrorMessage = ""
 
     Private lObjStatus As SysObjStatusConstants
@@ -68,7 +68,7 @@ Public Class TrkTransItem
             ObjStatus = lObjStatus
         End Get
         Set(ByVal vNewValue As SysObjStatusConstants)
-            ' Writes the status without checks. Setting CHANGED on a NEW object would turn its
+            ' Writes the status without checks. Setting Changed on a New object would turn its
             ' insert into an update.
             If lObjStatus <> vNewValue Then
                 lObjStatus = vNewValue
@@ -375,7 +375,7 @@ Public Class TrkTransItem
         End If
 
         ' Fields were filled directly, bypassing the setters, so the status is set here instead.
-        lObjStatus = OBJ_STATUS_UNCHANGE
+        lObjStatus = SysObjStatusLoaded
         Exit Function
 L1:
         ' A failed load leaves no partial data: every field, including the ID, returns to its
@@ -395,12 +395,12 @@ L1:
             Exit Function
         End If
 
-        ' The fields already match the stored row, so only the status flips to NEW and the ID to
+        ' The fields already match the stored row, so only the status flips to New and the ID to
         ' -1 until SaveToDB stores the inserted one; the insert never sends the ID.
-        If lKey = lTrkTransItemID And lObjStatus = OBJ_STATUS_UNCHANGE Then
+        If lKey = lTrkTransItemID And lObjStatus = SysObjStatusLoaded Then
             'Copy the data without loading from DB.
             lTrkTransItemID = -1
-            lObjStatus = OBJ_STATUS_NEW
+            lObjStatus = SysObjStatusNew
 
             CopyFromDB = True
             Exit Function
@@ -411,7 +411,7 @@ L1:
         If LoadFromDB(lKey) Then
             ' -1 marks the copy as unsaved, and the database assigns the key on insert.
             lTrkTransItemID = -1
-            lObjStatus = OBJ_STATUS_NEW
+            lObjStatus = SysObjStatusNew
 
             CopyFromDB = True
         Else
@@ -426,34 +426,34 @@ L1:
         If G_objService.DB_IsConnect Then
 
             Select Case lObjStatus
-                Case OBJ_STATUS_NEW 'Save new
+                Case SysObjStatusNew 'Save new
                     strSQL = GetInsertSQL()
                     ' The returned ID is stored even when it is not positive. Status then stays
-                    ' NEW, so a later save tries the insert again.
+                    ' New, so a later save tries the insert again.
                     lTrkTransItemID = G_objService.DB_GetInsertID(strSQL, False)
                     If lTrkTransItemID > 0 Then
-                        lObjStatus = OBJ_STATUS_UNCHANGE
+                        lObjStatus = SysObjStatusLoaded
                         SaveToDB = True
                     Else 'Insert exception
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
 
-                Case OBJ_STATUS_UNCHANGE 'Saved, no need save.
+                Case SysObjStatusLoaded 'Saved, no need save.
                     SaveToDB = True
 
-                Case OBJ_STATUS_CHANGED 'Update changes.
+                Case SysObjStatusChanged 'Update changes.
                     strSQL = GetUpdateSQL()
-                    ' On failure the status stays CHANGED, so the same update can be retried.
+                    ' On failure the status stays Changed, so the same update can be retried.
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                        lObjStatus = OBJ_STATUS_UNCHANGE
+                        lObjStatus = SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
 
-                ' Covers DELETE and any status outside the three cases above.
+                ' Covers Deleted and any status outside the three cases above.
                 Case Else
                     strErrorMsg = "当前对象状态错误!"
                     GoTo L2
@@ -490,7 +490,7 @@ L2:
 
             strSQL = "Delete From TrkTransItem Where TrkTransItemID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                lObjStatus = OBJ_STATUS_DELETE
+                lObjStatus = SysObjStatusDeleted
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -502,7 +502,7 @@ L2:
             GoTo L1
         End If
 
-        ' ClearData resets lObjStatus to the default, so the DELETE status set above does not
+        ' ClearData resets lObjStatus to the default, so the Deleted status set above does not
         ' survive a successful call. It also clears this object even when lKey named a different
         ' row.
         Call ClearData()
@@ -689,16 +689,16 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Only an unchanged object becomes CHANGED. A NEW object stays NEW so SaveToDB still inserts
-    ''' it, and a DELETE object stays DELETE, which SaveToDB rejects.
+    ''' Only an unchanged object becomes Changed. A New object stays New so SaveToDB still inserts
+    ''' it, and a Deleted object stays Deleted, which SaveToDB rejects.
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case OBJ_STATUS_NEW
-            Case OBJ_STATUS_CHANGED
-            Case OBJ_STATUS_UNCHANGE
-                lObjStatus = OBJ_STATUS_CHANGED
-            Case OBJ_STATUS_DELETE
+            Case SysObjStatusNew
+            Case SysObjStatusChanged
+            Case SysObjStatusLoaded
+                lObjStatus = SysObjStatusChanged
+            Case SysObjStatusDeleted
         End Select
     End Sub
 

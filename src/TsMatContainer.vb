@@ -73,7 +73,7 @@ Public Class TsMatContainer
 			Return strMakingPersonNo 
 		End Get
 		Set(ByVal value As String)
-			' Only a real change marks the record, so assigning the same value keeps a READ record
+			' Only a real change marks the record, so assigning the same value keeps a Loaded record
 			' unmodified.
 			If strMakingPersonNo <> value Then
 				strMakingPersonNo = value 
@@ -157,7 +157,7 @@ Public Class TsMatContainer
 
     ''' <summary>
     ''' A negative key, whether passed in or stored, means there is no row to read. On success the
-    ''' object becomes READ and any unsaved edits are overwritten.
+    ''' object becomes Loaded and any unsaved edits are overwritten.
     ''' </summary>
     Public Function LoadFromDB(Optional ByVal lKey As Integer = -1) As Boolean
         On Error GoTo ErrorHandle
@@ -175,7 +175,7 @@ Public Class TsMatContainer
             Return False
         End If
 
-        lObjStatus = SysConst.SysObjStatusConstants.READ
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
 
         Exit Function
 ErrorHandle:
@@ -188,18 +188,18 @@ ErrorHandle:
         If lKey < 0 Then lKey = lMatContainerID
         If lKey < 0 Then Return False
         ' The same key is already loaded and unedited, so the fields in memory match the row and
-        ' only the status flips to NEW_. MatContainerID is -1 until SaveToDB stores the inserted
+        ' only the status flips to New. MatContainerID is -1 until SaveToDB stores the inserted
         ' one.
-        If lKey = lMatContainerID And lObjStatus = SysConst.SysObjStatusConstants.READ Then 
+        If lKey = lMatContainerID And lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded Then 
             lMatContainerID = -1
-            lObjStatus = SysConst.SysObjStatusConstants.NEW_
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         Else
             If LoadFromDB(lKey) Then
                 ' Detached from the source row so the next save inserts a new row instead of
                 ' updating it.
                 lMatContainerID  = -1
-                lObjStatus = SysConst.SysObjStatusConstants.NEW_
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
                 Return True
             End If
         End If
@@ -207,8 +207,8 @@ ErrorHandle:
     End Function
 
     ''' <summary>
-    ''' The status decides the statement: NEW_ inserts, MODIFIED updates, READ writes nothing and
-    ''' returns True, and any other status, such as DESTROY, fails.
+    ''' The status decides the statement: New inserts, Changed updates, Loaded writes nothing and
+    ''' returns True, and any other status, such as Deleted, fails.
     ''' </summary>
     Public Function SaveToDB() As Boolean
         Dim strSql As String
@@ -217,32 +217,32 @@ ErrorHandle:
         If G_objService.DB_IsConnect Then
             Select Case lObjStatus
 
-                Case SysConst.SysObjStatusConstants.NEW_
+                Case SysConst.SysObjStatusConstants.SysObjStatusNew
                     strSql = GetInsertSQL()
 
                     ' Only an ID above zero counts as a successful insert. Otherwise the returned
                     ' value stays in MatContainerID and the call fails.
                     lMatContainerID = G_objService.DB_GetInsertID(strSql, False)
                     If lMatContainerID > 0 Then
-                        lObjStatus = SysConst.SysObjStatusConstants.READ
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo ErrorHandle
                     End If
 
-                Case SysConst.SysObjStatusConstants.MODIFIED
+                Case SysConst.SysObjStatusConstants.SysObjStatusChanged
                     strSql = GetUpdateSQL()
 
                     If G_objService.DB_ExecUpdateSQL(strSql, False) Then
-                        lObjStatus = SysConst.SysObjStatusConstants.READ
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo ErrorHandle
                     End If
 
-                Case SysConst.SysObjStatusConstants.READ
+                Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
                     Return True
 
                 Case Else  '状态错误
@@ -265,8 +265,8 @@ ErrorHandle:
 
     ''' <summary>
     ''' Deletes the row for lKey, or for MatContainerID when no key is given. On success ClearData
-    ''' resets this object to NEW_ with ID -1, even when lKey named another row, so callers never
-    ''' see DESTROY after a successful delete.
+    ''' resets this object to New with ID -1, even when lKey named another row, so callers never
+    ''' see Deleted after a successful delete.
     ''' </summary>
     Public Function Delete(Optional ByVal lKey As Integer = -1) As Boolean
         On Error GoTo ErrorHandle
@@ -282,7 +282,7 @@ ErrorHandle:
         If G_objService.DB_IsConnect Then
             Dim strSql = "Delete From TsMatContainer Where MatContainerID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSql, False) Then
-                lObjStatus = SysConst.SysObjStatusConstants.DESTROY
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusDeleted
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -383,11 +383,11 @@ ErrorHandle:
 	End Function
 
 	''' <summary>
-	''' Resets to a blank NEW_ record with ID -1. Unlike the other numbers, ValidFlag starts at 1,
+	''' Resets to a blank New record with ID -1. Unlike the other numbers, ValidFlag starts at 1,
 	''' and MakingDate gets the fixed value below rather than the current time.
 	''' </summary>
 	Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-		lObjStatus = SysConst.SysObjStatusConstants.NEW_
+		lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
 		lMatContainerID = -1
 		strMakingPersonNo = ""
 		dtMakingDate = "1900-01-01"
@@ -403,17 +403,17 @@ ErrorHandle:
     End Sub
 
     ''' <summary>
-    ''' Only READ moves to MODIFIED. A NEW_ record stays NEW_, so edits made before its first save
-    ''' still end in an insert, and DESTROY is left unchanged.
+    ''' Only Loaded moves to Changed. A New record stays New, so edits made before its first save
+    ''' still end in an insert, and Deleted is left unchanged.
     ''' </summary>
     Private Sub ChangeObjStatus()
         '设置记录状态
         Select Case lObjStatus
-            Case SysConst.SysObjStatusConstants.NEW_ '记录已建立
-            Case SysConst.SysObjStatusConstants.MODIFIED '记录已修改
-            Case SysConst.SysObjStatusConstants.READ '记录已读行完成
-                lObjStatus = SysConst.SysObjStatusConstants.MODIFIED
-            Case SysConst.SysObjStatusConstants.DESTROY '对象已销毁
+            Case SysConst.SysObjStatusConstants.SysObjStatusNew '记录已建立
+            Case SysConst.SysObjStatusConstants.SysObjStatusChanged '记录已修改
+            Case SysConst.SysObjStatusConstants.SysObjStatusLoaded '记录已读行完成
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusDeleted '对象已销毁
         End Select
     End Sub
 

@@ -229,13 +229,13 @@ Public Class TsObjAddressContact
             GoTo L1
         End If
 
-        ' The status becomes NORMAL only after a successful load, so an immediate SaveToDB writes
+        ' The status becomes Loaded only after a successful load, so an immediate SaveToDB writes
         ' nothing.
-        lObjStatus = SysConst.SysObjStatusConstants.STATUS_NORMAL
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
 
         Exit Function
 L1:
-        ' On any failure the object is reset to an empty NEW record, so old field values never mix
+        ' On any failure the object is reset to an empty New record, so old field values never mix
         ' with a failed load.
         ClearData()
         strErrorMsg = strErrorMsg & ErrorToString()
@@ -252,12 +252,12 @@ L1:
             Return False
         End If
 
-        ' When the object already holds this key unchanged, it only switches to NEW and skips the
+        ' When the object already holds this key unchanged, it only switches to New and skips the
         ' reload. The ID goes to -1 as after a reload.
-        If lKey = lTsObjAddressContactID And lObjStatus = SysConst.SysObjStatusConstants.STATUS_NORMAL Then
+        If lKey = lTsObjAddressContactID And lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded Then
             '同一个对象不必重新加载
             lTsObjAddressContactID = -1
-            lObjStatus = SysConst.SysObjStatusConstants.STATUS_NEW
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             CopyFromDB = True
             Exit Function
         End If
@@ -267,7 +267,7 @@ L1:
         End If
         '这是一个新纪录
         lTsObjAddressContactID = -1
-        lObjStatus = SysConst.SysObjStatusConstants.STATUS_NEW
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
         Return True
 
     End Function
@@ -280,32 +280,32 @@ L1:
 
         If G_objService.DB_IsConnect = True Then
             Select Case lObjStatus
-                Case SysConst.SysObjStatusConstants.STATUS_NEW
+                Case SysConst.SysObjStatusConstants.SysObjStatusNew
                     strSQL = GetInsertSQL()
                     ' The database assigns the new key, so the ID comes back from the insert. Only
                     ' a value above zero counts as success.
                     lTsObjAddressContactID = G_objService.DB_GetInsertID(strSQL, False)
                     If lTsObjAddressContactID > 0 Then
-                        lObjStatus = SysConst.SysObjStatusConstants.STATUS_NORMAL
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo L2
                     End If
-                Case SysConst.SysObjStatusConstants.STATUS_UPDATE
+                Case SysConst.SysObjStatusConstants.SysObjStatusChanged
                     strSQL = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                        lObjStatus = SysConst.SysObjStatusConstants.STATUS_NORMAL
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         SaveToDB = True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo L2
                     End If
-                ' A NORMAL object is treated as already saved and nothing is written. A setter that
-                ' changes a value turns NORMAL into STATUS_UPDATE, so edits are saved.
-                Case SysConst.SysObjStatusConstants.STATUS_NORMAL
+                ' A Loaded object is treated as already saved and nothing is written. A setter that
+                ' changes a value turns Loaded into Changed, so edits are saved.
+                Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
                     SaveToDB = True
-                ' Any other status, such as STATUS_BOOKED, is refused.
+                ' Any other status, such as Deleted, is refused.
                 Case Else
                     strErrorMsg = "当前对象状态错误!"
                     GoTo L2
@@ -340,7 +340,7 @@ L2:
         If G_objService.DB_IsConnect = True Then
             strSQL = "Delete From TsObjAddressContact" & " Where TsObjAddressContactID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
-                lObjStatus = SysConst.SysObjStatusConstants.STATUS_NEW
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -457,11 +457,11 @@ L0:
     End Function
 
     ''' <summary>
-    ''' These defaults define an empty NEW record. An ID of -1 is what LoadFromDB, CopyFromDB and
+    ''' These defaults define an empty New record. An ID of -1 is what LoadFromDB, CopyFromDB and
     ''' Delete treat as having no key.
     ''' </summary>
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-        lObjStatus = SysConst.SysObjStatusConstants.STATUS_NEW
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
         lTsObjAddressContactID = -1
         lTsObjAddressID = -1
         strContactNo = ""
@@ -485,16 +485,16 @@ L0:
     End Sub
 
     ''' <summary>
-    ''' Only NORMAL moves to UPDATE. A NEW record stays NEW so it is still inserted, and a BOOKED
+    ''' Only Loaded moves to Changed. A New record stays New so it is still inserted, and a Deleted
     ''' record keeps its status.
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case SysConst.SysObjStatusConstants.STATUS_NEW
-            Case SysConst.SysObjStatusConstants.STATUS_UPDATE
-            Case SysConst.SysObjStatusConstants.STATUS_NORMAL
-                lObjStatus = SysConst.SysObjStatusConstants.STATUS_UPDATE
-            Case SysConst.SysObjStatusConstants.STATUS_BOOKED
+            Case SysConst.SysObjStatusConstants.SysObjStatusNew
+            Case SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 

@@ -24,7 +24,7 @@ Public Class TrkTrace
     Private lGPSFromType As Integer                                     '定位来源
 
     ''' <summary>
-    ''' A new object starts as OBJ_NEW with default values, so its first SaveToDB inserts.
+    ''' A new object starts as New with default values, so its first SaveToDB inserts.
     ''' </summary>
     Public Sub New()
         SetDefaultNew()
@@ -44,7 +44,7 @@ Public Class TrkTrace
     End Function
 
     ''' <summary>
-    ''' Setting the status directly bypasses dirty tracking. For example, setting OBJ_SELECT makes
+    ''' Setting the status directly bypasses dirty tracking. For example, setting Loaded makes
     ''' SaveToDB skip pending edits.
     ''' </summary>
     Property ObjStatus() As SysConst.SysObjStatusConstants
@@ -264,7 +264,7 @@ Public Class TrkTrace
     End Property
 
     ''' <summary>
-    ''' Loads row lKey and marks the object OBJ_SELECT (unchanged). A negative key falls back to the
+    ''' Loads row lKey and marks the object Loaded (unchanged). A negative key falls back to the
     ''' current TrkTraceID. If that is also negative, it returns False and leaves the data and
     ''' message untouched. Any other failure, including a missing row, clears all fields back to
     ''' new-object defaults.
@@ -284,7 +284,7 @@ Public Class TrkTrace
             GoTo ErrorHandler
         End If
         ' Reached only after a successful load, so the freshly loaded values count as unchanged.
-        lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
         Return bReturn
 ErrorHandler:
         ClearData()
@@ -303,13 +303,13 @@ ErrorHandler:
         If lKey < 0 Then lKey = lTrkTraceID
         If lKey < 0 Then
             Return False
-        ElseIf lKey = lTrkTraceID And lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT Then
+        ElseIf lKey = lTrkTraceID And lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded Then
             lTrkTraceID = -1
-            lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         ElseIf LoadFromDB(lKey) = True Then
             lTrkTraceID = -1
-            lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         Else
             Return False
@@ -317,37 +317,37 @@ ErrorHandler:
     End Function
 
     ''' <summary>
-    ''' Writes according to ObjStatus. OBJ_NEW inserts and OBJ_UPDATE updates by TrkTraceID.
-    ''' OBJ_SELECT has nothing to write and returns True without touching the database. Any other
-    ''' state fails. On success the object is OBJ_SELECT again.
+    ''' Writes according to ObjStatus. New inserts and Changed updates by TrkTraceID.
+    ''' Loaded has nothing to write and returns True without touching the database. Any other
+    ''' state fails. On success the object is Loaded again.
     ''' </summary>
     Public Function SaveToDB() As Boolean
         On Error GoTo ErrorHandler
         Dim strSql As String
         If G_objService.DB_IsConnect Then
             Select Case lObjStatus
-                Case SysConst.SysObjStatusConstants.OBJ_NEW
+                Case SysConst.SysObjStatusConstants.SysObjStatusNew
                     strSql = GetInsertSQL()
                     ' The insert reports the generated key. A value of zero or less counts as
-                    ' failure, and the status stays OBJ_NEW, so a retry inserts again.
+                    ' failure, and the status stays New, so a retry inserts again.
                     lTrkTraceID = G_objService.DB_GetInsertID(strSql, False)
                     If lTrkTraceID > 0 Then
-                        lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo ErrorHandler
                     End If
-                Case SysConst.SysObjStatusConstants.OBJ_UPDATE
+                Case SysConst.SysObjStatusConstants.SysObjStatusChanged
                     strSql = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSql, False) Then
-                        lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo ErrorHandler
                     End If
-                Case SysConst.SysObjStatusConstants.OBJ_SELECT
+                Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
                     Return True
                 Case Else
                     strErrorMsg = "当前对象状态错误!"
@@ -379,7 +379,7 @@ ErrorHandler:
         If G_objService.DB_IsConnect Then
             strSql = "Delete From TrkTrace Where TrkTraceID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSql, False) Then
-                lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -503,12 +503,12 @@ ErrorHandler:
     End Function
 
     ''' <summary>
-    ''' Resets to the state of a fresh object: OBJ_NEW, keys -1, numbers 0, strings empty and dates
+    ''' Resets to the state of a fresh object: New, keys -1, numbers 0, strings empty and dates
     ''' 1900-01-01. The -1 keys are what the "&lt; 0" checks in LoadFromDB, CopyFromDB and Delete
     ''' read as no row.
     ''' </summary>
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-        lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
         lTrkTraceID = -1
         lOrderBillID = -1
         lTrkCarBillID = -1
@@ -533,17 +533,17 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Dirty tracking: only a loaded, unchanged row (OBJ_SELECT) becomes OBJ_UPDATE. OBJ_NEW stays
-    ''' new, so edits made before the first save still go out as an insert. OBJ_UPDATE is already
-    ''' dirty. OBJ_COPY is left alone, and SaveToDB rejects that state.
+    ''' Dirty tracking: only a loaded, unchanged row (Loaded) becomes Changed. New stays
+    ''' new, so edits made before the first save still go out as an insert. Changed is already
+    ''' dirty. Deleted is left alone, and SaveToDB rejects that state.
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case SysConst.SysObjStatusConstants.OBJ_NEW
-            Case SysConst.SysObjStatusConstants.OBJ_UPDATE
-            Case SysConst.SysObjStatusConstants.OBJ_SELECT
-                lObjStatus = SysConst.SysObjStatusConstants.OBJ_UPDATE
-            Case SysConst.SysObjStatusConstants.OBJ_COPY
+            Case SysConst.SysObjStatusConstants.SysObjStatusNew
+            Case SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 

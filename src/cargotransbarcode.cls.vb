@@ -15,7 +15,7 @@ Public Class TrkTransBarCode
     Private lTransFromType As Integer                                   '转换方式，0: 扫描转换，1：提交转换，2：事件转换
 
     ''' <summary>
-    ''' Starts as OBJ_NEW, so the first SaveToDB inserts.
+    ''' Starts as New, so the first SaveToDB inserts.
     ''' </summary>
     Public Sub New()
         SetDefaultNew()
@@ -159,7 +159,7 @@ Public Class TrkTransBarCode
             strErrorMsg = "没有数据库联结!"
             GoTo ErrorHandler
         End If
-        lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
         Return bReturn
 ErrorHandler:
         ClearData()
@@ -171,7 +171,7 @@ ErrorHandler:
 
     ''' <summary>
     ''' Prepares an unsaved copy of row lKey to be inserted as a new conversion record. If this row
-    ''' is already loaded and unchanged, it only switches to OBJ_NEW and keeps the current ID, which
+    ''' is already loaded and unchanged, it only switches to New and keeps the current ID, which
     ''' GetInsertSQL ignores and SaveToDB replaces. Otherwise it reloads the row, discarding unsaved
     ''' edits.
     ''' </summary>
@@ -179,13 +179,13 @@ ErrorHandler:
         If lKey < 0 Then lKey = lTrkTransBarCodeID
         If lKey < 0 Then
             Return False
-        ElseIf lKey = lTrkTransBarCodeID And lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT Then
+        ElseIf lKey = lTrkTransBarCodeID And lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded Then
             lTrkTransBarCodeID = -1
-            lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         ElseIf LoadFromDB(lKey) = True Then
             lTrkTransBarCodeID = -1
-            lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+            lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
             Return True
         Else
             Return False
@@ -193,35 +193,35 @@ ErrorHandler:
     End Function
 
     ''' <summary>
-    ''' OBJ_NEW inserts and takes the generated key, and OBJ_UPDATE rewrites the row. OBJ_SELECT
+    ''' New inserts and takes the generated key, and Changed rewrites the row. Loaded
     ''' returns True with no database call, and any other state fails. An insert key of zero or less
-    ''' counts as failure and leaves the object OBJ_NEW.
+    ''' counts as failure and leaves the object New.
     ''' </summary>
     Public Function SaveToDB() As Boolean
         On Error GoTo ErrorHandler
         Dim strSql As String
         If G_objService.DB_IsConnect Then
             Select Case lObjStatus
-                Case SysConst.SysObjStatusConstants.OBJ_NEW
+                Case SysConst.SysObjStatusConstants.SysObjStatusNew
                     strSql = GetInsertSQL()
                     lTrkTransBarCodeID = G_objService.DB_GetInsertID(strSql, False)
                     If lTrkTransBarCodeID > 0 Then
-                        lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "新增数据错误!"
                         GoTo ErrorHandler
                     End If
-                Case SysConst.SysObjStatusConstants.OBJ_UPDATE
+                Case SysConst.SysObjStatusConstants.SysObjStatusChanged
                     strSql = GetUpdateSQL()
                     If G_objService.DB_ExecUpdateSQL(strSql, False) Then
-                        lObjStatus = SysConst.SysObjStatusConstants.OBJ_SELECT
+                        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusLoaded
                         Return True
                     Else
                         strErrorMsg = "更新数据错误!"
                         GoTo ErrorHandler
                     End If
-                Case SysConst.SysObjStatusConstants.OBJ_SELECT
+                Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
                     Return True
                 Case Else
                     strErrorMsg = "当前对象状态错误!"
@@ -253,7 +253,7 @@ ErrorHandler:
         If G_objService.DB_IsConnect Then
             strSql = "Delete From TrkTransBarCode Where TrkTransBarCodeID= " & lKey
             If G_objService.DB_ExecUpdateSQL(strSql, False) Then
-                lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
                 Delete = True
             Else
                 strErrorMsg = "删除数据错误!"
@@ -342,7 +342,7 @@ ErrorHandler:
     ''' '1900-01-01 00:00:00'. TransFromType 0 is the first listed mode.
     ''' </summary>
     Public Sub ClearData(Optional ByVal bCopy As Boolean = False)
-        lObjStatus = SysConst.SysObjStatusConstants.OBJ_NEW
+        lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
         lTrkTransBarCodeID = -1
         lTrkTransItemID = -1
         lTrkCargoBarCodeID = -1
@@ -357,16 +357,16 @@ ErrorHandler:
     End Sub
 
     ''' <summary>
-    ''' Same dirty tracking as TrkTrace: only OBJ_SELECT moves to OBJ_UPDATE. OBJ_NEW stays an
-    ''' insert, and OBJ_COPY is left for SaveToDB to reject.
+    ''' Same dirty tracking as TrkTrace: only Loaded moves to Changed. New stays an
+    ''' insert, and Deleted is left for SaveToDB to reject.
     ''' </summary>
     Private Sub ChangeObjStatus()
         Select Case lObjStatus
-            Case SysConst.SysObjStatusConstants.OBJ_NEW
-            Case SysConst.SysObjStatusConstants.OBJ_UPDATE
-            Case SysConst.SysObjStatusConstants.OBJ_SELECT
-                lObjStatus = SysConst.SysObjStatusConstants.OBJ_UPDATE
-            Case SysConst.SysObjStatusConstants.OBJ_COPY
+            Case SysConst.SysObjStatusConstants.SysObjStatusNew
+            Case SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusLoaded
+                lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusChanged
+            Case SysConst.SysObjStatusConstants.SysObjStatusDeleted
         End Select
     End Sub
 

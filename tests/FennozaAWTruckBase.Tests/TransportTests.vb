@@ -38,7 +38,7 @@ Public Class TransportTests
         Assert.True(objStock.SetService(objService))
         Assert.False(objStock.SaveToDB())
         Assert.Equal("当前对象状态错误!", objStock.ErrorMessage)
-        Dim objBill As New TrkTransBill With {.ObjStatus = SysConst.SysObjStatusConstants.DESTROY}
+        Dim objBill As New TrkTransBill With {.ObjStatus = SysConst.SysObjStatusConstants.SysObjStatusDeleted}
         Assert.True(objBill.SetService(objService))
         Assert.False(objBill.SaveToDB())
         Assert.Equal("当前对象状态错误!", objBill.ErrorMessage)

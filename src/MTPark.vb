@@ -1,6 +1,5 @@
 Imports ADODB
 Imports AWSysBase.SysConst
-Imports AWSysBase.SysBase
 
 ''' <summary>
 ''' Holds one MTPark row in memory. ObjStatus decides what SaveToDB does: New inserts, Changed

@@ -2,7 +2,6 @@ Imports ADODB
 
 Imports AWSysBase.SysConst
 Imports AWSysBase.SysConst.SysObjStatusConstants
-Imports AWSysBase.SysError
 
 ''' <summary>
 ''' One line item of a truck transport bill. Setters move Loaded to Changed, LoadFromDB and

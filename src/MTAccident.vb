@@ -485,7 +485,7 @@ L1:
     '********************************************************************************
     Private Function LoadDataFromDB(ByVal lKey As Integer) As Boolean
 
-        Dim Upd As ADODB.Recordset
+        Dim rsData As ADODB.Recordset
         Dim strSql As String
 
         On Error GoTo L0
@@ -493,39 +493,39 @@ L1:
         strSql = "Select * From MTAccident " & _
         " Where AccidentNo = " & lKey
 
-        Upd = G_objService.DB_ExecSelectSQL(strSql, False)
+        rsData = G_objService.DB_ExecSelectSQL(strSql, False)
 
         ' Only the first row is read; EOF means no row has this key.
-        If Upd.EOF = True Then
+        If rsData.EOF = True Then
 
             LoadDataFromDB = False
-            Upd.Close()
+            rsData.Close()
             Exit Function
         End If
         LoadDataFromDB = True
 
-        strAccidentNo = G_objService.SB_MyTrim(Upd.Fields("AccidentNo").Value)
-        strAcdNameC = G_objService.SB_MyTrim(Upd.Fields("AcdNameC").Value)
-        strAcdNameE = G_objService.SB_MyTrim(Upd.Fields("AcdNameE").Value)
-        strRemberCode = G_objService.SB_MyTrim(Upd.Fields("RemberCode").Value)
-        lValidFlag = G_objService.SB_MyVal(Upd.Fields("ValidFlag").Value)
-        lDeleteFlag = G_objService.SB_MyVal(Upd.Fields("DeleteFlag").Value)
-        strClassNo = G_objService.SB_MyTrim(Upd.Fields("ClassNo").Value)
-        lSubLevel = G_objService.SB_MyVal(Upd.Fields("SubLevel").Value)
-        strStandarCode = G_objService.SB_MyTrim(Upd.Fields("StandarCode").Value)
-        strFatherNo = G_objService.SB_MyTrim(Upd.Fields("FatherNo").Value)
-        strNote = G_objService.SB_MyTrim(Upd.Fields("Note").Value)
-        strMakingPersonNo = G_objService.SB_MyTrim(Upd.Fields("MakingPersonNo").Value)
-        dtMakingdate = G_objService.DB_MyDate(Upd.Fields("Makingdate").Value)
-        strSectionNo = G_objService.SB_MyTrim(Upd.Fields("SectionNo").Value)
-        strDepartmentNo = G_objService.SB_MyTrim(Upd.Fields("DepartmentNo").Value)
-        cAcdSysPoint = G_objService.SB_MyVal(Upd.Fields("AcdSysPoint").Value)
-        lAccidentType = G_objService.SB_MyVal(Upd.Fields("AccidentType").Value)
+        strAccidentNo = G_objService.SB_MyTrim(rsData.Fields("AccidentNo").Value)
+        strAcdNameC = G_objService.SB_MyTrim(rsData.Fields("AcdNameC").Value)
+        strAcdNameE = G_objService.SB_MyTrim(rsData.Fields("AcdNameE").Value)
+        strRemberCode = G_objService.SB_MyTrim(rsData.Fields("RemberCode").Value)
+        lValidFlag = G_objService.SB_MyVal(rsData.Fields("ValidFlag").Value)
+        lDeleteFlag = G_objService.SB_MyVal(rsData.Fields("DeleteFlag").Value)
+        strClassNo = G_objService.SB_MyTrim(rsData.Fields("ClassNo").Value)
+        lSubLevel = G_objService.SB_MyVal(rsData.Fields("SubLevel").Value)
+        strStandarCode = G_objService.SB_MyTrim(rsData.Fields("StandarCode").Value)
+        strFatherNo = G_objService.SB_MyTrim(rsData.Fields("FatherNo").Value)
+        strNote = G_objService.SB_MyTrim(rsData.Fields("Note").Value)
+        strMakingPersonNo = G_objService.SB_MyTrim(rsData.Fields("MakingPersonNo").Value)
+        dtMakingdate = G_objService.DB_MyDate(rsData.Fields("Makingdate").Value)
+        strSectionNo = G_objService.SB_MyTrim(rsData.Fields("SectionNo").Value)
+        strDepartmentNo = G_objService.SB_MyTrim(rsData.Fields("DepartmentNo").Value)
+        cAcdSysPoint = G_objService.SB_MyVal(rsData.Fields("AcdSysPoint").Value)
+        lAccidentType = G_objService.SB_MyVal(rsData.Fields("AccidentType").Value)
 
-        Upd.Close()
+        rsData.Close()
         Exit Function
 L0:
-        If Not Upd Is Nothing Then Upd.Close()
+        If Not rsData Is Nothing Then rsData.Close()
 
         strErrorMsg = strErrorMsg & Err.Description
         LoadDataFromDB = False

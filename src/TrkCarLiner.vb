@@ -330,15 +330,15 @@ L1:
     End Function
     Public Function SaveToDB() As Boolean
         On Error GoTo L2
-        Dim STmpSQLstr As String
+        Dim strSQL As String
         If G_objService.DB_IsConnect Then
             Select Case lObjStatus
                 Case SysObjStatusConstants.SysObjStatusNew '对象状态_新对象
                     '生成插入语句
-                    STmpSQLstr = GetInsertSQL()
+                    strSQL = GetInsertSQL()
                     ' The returned ID is stored even when it is 0 or negative. The status then
                     ' stays New, so a repeated save inserts again.
-                    lTrkCarLinerID = G_objService.DB_GetInsertID(STmpSQLstr, False)
+                    lTrkCarLinerID = G_objService.DB_GetInsertID(strSQL, False)
                     If lTrkCarLinerID > 0 Then
                         lObjStatus = SysObjStatusConstants.SysObjStatusLoaded ' 对象状态_在数据库中
                         SaveToDB = True
@@ -348,8 +348,8 @@ L1:
                     End If
                 Case SysObjStatusConstants.SysObjStatusChanged
                     '生成更新语句
-                    STmpSQLstr = GetUpdateSQL()
-                    If G_objService.DB_ExecUpdateSQL(STmpSQLstr, False) Then
+                    strSQL = GetUpdateSQL()
+                    If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
                         lObjStatus = SysObjStatusConstants.SysObjStatusLoaded ' 对象状态_在数据库中
                         SaveToDB = True
                     Else

@@ -390,40 +390,40 @@ L1:
 	Private Function LoadDataFromDB(lKey As Integer) As Boolean
 		On Error GoTo L0
 		Dim strSQL As String
-		Dim hR As ADODB.Recordset
+		Dim rsData As ADODB.Recordset
 
 		strSQL = "Select * From TrkDriver Where TrkDriverID = " & CStr(lKey)
-		hR = G_objService.DB_ExecSelectSQL(strSQL, False)
+		rsData = G_objService.DB_ExecSelectSQL(strSQL, False)
 		' No matching row gives False with no message of its own. LoadFromDB then clears the
 		' object.
-		If hR.EOF = True Then
+		If rsData.EOF = True Then
 			LoadDataFromDB = False
-			hR.Close()
+			rsData.Close()
 			Exit Function
 		End If
 
 		LoadDataFromDB = True
 
-		lTrkDriverID =G_objService.SB_MyVal(hR.Fields("TrkDriverID").Value)		 'TrkDriverID
-		lOrderBillID =G_objService.SB_MyVal(hR.Fields("OrderBillID").Value)		'*订单编号 OrderBillID
-		lTrkCarBillID =G_objService.SB_MyVal(hR.Fields("TrkCarBillID").Value)		'*车辆订单号 TrkCarBillID
-		lTrkTraceID =G_objService.SB_MyVal(hR.Fields("TrkTraceID").Value)		'*车货跟踪编号 TrkTraceID
-		dtMakingDate =G_objService.DB_MyDate(hR.Fields("MakingDate").Value)		'*制单日期 MakingDate
-		strMakingPersonNo =G_objService.SB_MyTrim(hR.Fields("MakingPersonNo").Value)		'*制单人 MakingPersonNo
-		strDriverName =G_objService.SB_MyTrim(hR.Fields("DriverName").Value)		'*司机姓名 DriverName
-		strDriverMobile =G_objService.SB_MyTrim(hR.Fields("DriverMobile").Value)		'*司机移动电话 DriverMobile
-		strDriverCarCode =G_objService.SB_MyTrim(hR.Fields("DriverCarCode").Value)		'*司机车牌号 DriverCarCode
-		strDriverCarTypeNo =G_objService.SB_MyTrim(hR.Fields("DriverCarTypeNo").Value)		'*司机车辆类型编号 DriverCarTypeNo
-		strDriverNote =G_objService.SB_MyTrim(hR.Fields("DriverNote").Value)		'*司机留言 DriverNote
-		strMakingWX =G_objService.SB_MyTrim(hR.Fields("MakingWX").Value)		'*制单人微信 MakingWX
-		cDriverLongitude =G_objService.SB_MyVal(hR.Fields("DriverLongitude").Value)		'*司机经度 DriverLongitude
-		cDriverLatitude =G_objService.SB_MyVal(hR.Fields("DriverLatitude").Value)		'*司机纬度 DriverLatitude
-		strDriverLocation =G_objService.SB_MyTrim(hR.Fields("DriverLocation").Value)		'*司机地址 DriverLocation
+		lTrkDriverID =G_objService.SB_MyVal(rsData.Fields("TrkDriverID").Value)		 'TrkDriverID
+		lOrderBillID =G_objService.SB_MyVal(rsData.Fields("OrderBillID").Value)		'*订单编号 OrderBillID
+		lTrkCarBillID =G_objService.SB_MyVal(rsData.Fields("TrkCarBillID").Value)		'*车辆订单号 TrkCarBillID
+		lTrkTraceID =G_objService.SB_MyVal(rsData.Fields("TrkTraceID").Value)		'*车货跟踪编号 TrkTraceID
+		dtMakingDate =G_objService.DB_MyDate(rsData.Fields("MakingDate").Value)		'*制单日期 MakingDate
+		strMakingPersonNo =G_objService.SB_MyTrim(rsData.Fields("MakingPersonNo").Value)		'*制单人 MakingPersonNo
+		strDriverName =G_objService.SB_MyTrim(rsData.Fields("DriverName").Value)		'*司机姓名 DriverName
+		strDriverMobile =G_objService.SB_MyTrim(rsData.Fields("DriverMobile").Value)		'*司机移动电话 DriverMobile
+		strDriverCarCode =G_objService.SB_MyTrim(rsData.Fields("DriverCarCode").Value)		'*司机车牌号 DriverCarCode
+		strDriverCarTypeNo =G_objService.SB_MyTrim(rsData.Fields("DriverCarTypeNo").Value)		'*司机车辆类型编号 DriverCarTypeNo
+		strDriverNote =G_objService.SB_MyTrim(rsData.Fields("DriverNote").Value)		'*司机留言 DriverNote
+		strMakingWX =G_objService.SB_MyTrim(rsData.Fields("MakingWX").Value)		'*制单人微信 MakingWX
+		cDriverLongitude =G_objService.SB_MyVal(rsData.Fields("DriverLongitude").Value)		'*司机经度 DriverLongitude
+		cDriverLatitude =G_objService.SB_MyVal(rsData.Fields("DriverLatitude").Value)		'*司机纬度 DriverLatitude
+		strDriverLocation =G_objService.SB_MyTrim(rsData.Fields("DriverLocation").Value)		'*司机地址 DriverLocation
 
-		hR.Close()
+		rsData.Close()
 		Exit Function
 L0:
-		If Not hR Is Nothing Then hR.Close()
+		If Not rsData Is Nothing Then rsData.Close()
 		strErrorMsg = strErrorMsg & ErrorToString()
 		Return False
 	End Function

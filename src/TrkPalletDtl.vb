@@ -342,31 +342,31 @@ Delete_Err:
     Private Function LoadDataFromDB(lKey As Integer) As Boolean
         On Error GoTo LoadDataFromDB_Err
         '执行读取
-        Dim qy As ADODB.Recordset
-        qy = G_objService.DB_ExecSelectSQL("Select * From TrkPalletDtl Where TrkPalletDtlID = " & lKey, False)
+        Dim rsData As ADODB.Recordset
+        rsData = G_objService.DB_ExecSelectSQL("Select * From TrkPalletDtl Where TrkPalletDtlID = " & lKey, False)
         ' No matching row returns False without adding a message of its own.
-        If qy.EOF Then
+        If rsData.EOF Then
             LoadDataFromDB = False
-            qy.Close()
+            rsData.Close()
             Exit Function
         End If
 
         ' Fields are assigned directly rather than through the properties, so loading does not
         ' mark the object changed.
         LoadDataFromDB = True
-        lTrkPalletDtlID = G_objService.SB_MyVal(qy.Fields("TrkPalletDtlID").Value) '货物明细ID
-        lTrkPalletID = G_objService.SB_MyVal(qy.Fields("TrkPalletID").Value) '货盘打包ID
-        lTrkCargoItemID = G_objService.SB_MyVal(qy.Fields("TrkCargoItemID").Value) '货物项目ID
-        cPalletDtlQty = G_objService.SB_MyVal(qy.Fields("PalletDtlQty").Value) '子货物托盘数量
-        cPalletDtlPkgQty = G_objService.SB_MyVal(qy.Fields("PalletDtlPkgQty").Value) '件数
-        lPalletDtlStatus = G_objService.SB_MyVal(qy.Fields("PalletDtlStatus").Value) '托盘状态
-        strPalletDtlCode = G_objService.SB_MyTrim(qy.Fields("PalletDtlCode").Value) '子货物编码（内部码）
-        dtMakingDate = G_objService.DB_MyDate(qy.Fields("MakingDate").Value) '制单日期
-        strMakingPersonNo = G_objService.SB_MyTrim(qy.Fields("MakingPersonNo").Value) '制单人编号
-        qy.Close()
+        lTrkPalletDtlID = G_objService.SB_MyVal(rsData.Fields("TrkPalletDtlID").Value) '货物明细ID
+        lTrkPalletID = G_objService.SB_MyVal(rsData.Fields("TrkPalletID").Value) '货盘打包ID
+        lTrkCargoItemID = G_objService.SB_MyVal(rsData.Fields("TrkCargoItemID").Value) '货物项目ID
+        cPalletDtlQty = G_objService.SB_MyVal(rsData.Fields("PalletDtlQty").Value) '子货物托盘数量
+        cPalletDtlPkgQty = G_objService.SB_MyVal(rsData.Fields("PalletDtlPkgQty").Value) '件数
+        lPalletDtlStatus = G_objService.SB_MyVal(rsData.Fields("PalletDtlStatus").Value) '托盘状态
+        strPalletDtlCode = G_objService.SB_MyTrim(rsData.Fields("PalletDtlCode").Value) '子货物编码（内部码）
+        dtMakingDate = G_objService.DB_MyDate(rsData.Fields("MakingDate").Value) '制单日期
+        strMakingPersonNo = G_objService.SB_MyTrim(rsData.Fields("MakingPersonNo").Value) '制单人编号
+        rsData.Close()
         Exit Function
 LoadDataFromDB_Err:
-        If Not qy Is Nothing Then qy.Close()
+        If Not rsData Is Nothing Then rsData.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
     End Function

@@ -386,34 +386,34 @@ Delete_Err:
     Private Function LoadDataFromDB(lKey As Integer) As Boolean
         On Error GoTo LoadDataFromDB_Err
         '执行读取
-        Dim qy As ADODB.Recordset
-        qy = G_objService.DB_ExecSelectSQL("Select * From TrkScore Where TrkScoreID = " & lKey, False)
+        Dim rsData As ADODB.Recordset
+        rsData = G_objService.DB_ExecSelectSQL("Select * From TrkScore Where TrkScoreID = " & lKey, False)
         ' No matching row returns False without adding a message of its own.
-        If qy.EOF Then
+        If rsData.EOF Then
             LoadDataFromDB = False
-            qy.Close()
+            rsData.Close()
             Exit Function
         End If
 
         ' Fields are assigned directly rather than through the properties, so loading does not
         ' mark the object changed.
         LoadDataFromDB = True
-        lTrkScoreID = G_objService.SB_MyVal(qy.Fields("TrkScoreID").Value) '托运评分ID
-        lOrderBillID = G_objService.SB_MyVal(qy.Fields("OrderBillID").Value) '来源订单ID
-        lTrkCarBillID = G_objService.SB_MyVal(qy.Fields("TrkCarBillID").Value) '运输单ID
-        lTrkTraceID = G_objService.SB_MyVal(qy.Fields("TrkTraceID").Value) '运输跟踪ID
-        cScoreNum1 = G_objService.SB_MyVal(qy.Fields("ScoreNum1").Value) '运费评分
-        cScoreNum2 = G_objService.SB_MyVal(qy.Fields("ScoreNum2").Value) '服务水平评分
-        cScoreNum3 = G_objService.SB_MyVal(qy.Fields("ScoreNum3").Value) '及时性评分
-        cScoreNum4 = G_objService.SB_MyVal(qy.Fields("ScoreNum4").Value) '安全性评分
-        cScoreNum5 = G_objService.SB_MyVal(qy.Fields("ScoreNum5").Value) '货损率评分
-        strMakingPresonNo = G_objService.SB_MyTrim(qy.Fields("MakingPresonNo").Value) '制单人编号
-        dtMakingDate = G_objService.DB_MyDate(qy.Fields("MakingDate").Value) '制单日期时间
-        strScoreNote = G_objService.SB_MyTrim(qy.Fields("ScoreNote").Value) '评语
-        qy.Close()
+        lTrkScoreID = G_objService.SB_MyVal(rsData.Fields("TrkScoreID").Value) '托运评分ID
+        lOrderBillID = G_objService.SB_MyVal(rsData.Fields("OrderBillID").Value) '来源订单ID
+        lTrkCarBillID = G_objService.SB_MyVal(rsData.Fields("TrkCarBillID").Value) '运输单ID
+        lTrkTraceID = G_objService.SB_MyVal(rsData.Fields("TrkTraceID").Value) '运输跟踪ID
+        cScoreNum1 = G_objService.SB_MyVal(rsData.Fields("ScoreNum1").Value) '运费评分
+        cScoreNum2 = G_objService.SB_MyVal(rsData.Fields("ScoreNum2").Value) '服务水平评分
+        cScoreNum3 = G_objService.SB_MyVal(rsData.Fields("ScoreNum3").Value) '及时性评分
+        cScoreNum4 = G_objService.SB_MyVal(rsData.Fields("ScoreNum4").Value) '安全性评分
+        cScoreNum5 = G_objService.SB_MyVal(rsData.Fields("ScoreNum5").Value) '货损率评分
+        strMakingPresonNo = G_objService.SB_MyTrim(rsData.Fields("MakingPresonNo").Value) '制单人编号
+        dtMakingDate = G_objService.DB_MyDate(rsData.Fields("MakingDate").Value) '制单日期时间
+        strScoreNote = G_objService.SB_MyTrim(rsData.Fields("ScoreNote").Value) '评语
+        rsData.Close()
         Exit Function
 LoadDataFromDB_Err:
-        If Not qy Is Nothing Then qy.Close()
+        If Not rsData Is Nothing Then rsData.Close()
         strErrorMsg = strErrorMsg & ErrorToString()
         LoadDataFromDB = False
     End Function

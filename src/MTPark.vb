@@ -624,7 +624,6 @@ L1:
         On Error GoTo L2
 
         Dim strSQL As String
-        Dim bFlg As Boolean
         ' Each status branch needs the connection, so the check comes before the status is read.
         If G_objService.DB_IsConnect() = True Then
             Select Case lObjStatus
@@ -644,9 +643,8 @@ L1:
                     ' a duplicate the status stays New and ParkNo keeps the tried value. The
                     ' message is set without the error-handler suffix.
                     If CheckKeyExist(strParkNo) = True Then
-                        bFlg = False
                         strErrorMsg = "保存失败: 当前编号的记录已经存在!"
-                        Return bFlg
+                        Return False
                     End If
                     ' An empty ClassNo is filled from system parameter 106, but only on insert. An
                     ' update writes ClassNo as it stands, even when empty.

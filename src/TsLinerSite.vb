@@ -259,9 +259,8 @@ ErrorHandle:
 
         If lKey < 0 Then lKey = lLinerSiteID
         If lKey < 0 Then
-            Dim b = False
             strErrorMsg = "请输入编号!"
-            Return b
+            Return False
         End If
 
         Delete = False

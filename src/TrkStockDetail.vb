@@ -594,13 +594,12 @@ L2:
         If lKey < 0 Then lKey = lTrkStockDetailID
 
         If lKey < 0 Then
-            Dim bReturn As Boolean = False
             strErrorMsg = "请输入编号!"
 
-            Return bReturn
+            Return False
         End If
 
-        Dim bReturn1 As Boolean = False
+        Dim bReturn As Boolean = False
 
         If G_objService.DB_IsConnect Then
             Dim strSQL As String
@@ -610,13 +609,13 @@ L2:
             ' is not the one held here.
             If G_objService.DB_ExecUpdateSQL(strSQL, False) Then
                 lObjStatus = SysConst.SysObjStatusConstants.SysObjStatusNew
-                bReturn1 = True
+                bReturn = True
             Else
                 strErrorMsg = "删除数据错误!"
                 GoTo L1
             End If
 
-            bReturn1 = True
+            bReturn = True
         Else
             strErrorMsg = "没有数据库联结!"
             GoTo L1
@@ -625,7 +624,7 @@ L2:
         '   数据清零
         ClearData()
 
-        Return bReturn1
+        Return bReturn
 
 L1:
         strErrorMsg = strErrorMsg & ErrorToString()
